@@ -57,7 +57,7 @@ namespace LorveVex
         
         public string GetConsolePath()
         {
-            return System.IO.Path.GetDirectoryName(System.Diagnostics.Process.GetCurrentProcess().MainModule.FileName);             
+            return AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar);             
         }
 
         
@@ -96,49 +96,49 @@ namespace LorveVex
             switch (obyAction.IdAction)
             {               
             
-                case (int)ActionExecutorEnum.CopyAndUnzip:
+                case (int)EnumSincAction.CopyAndUnzip:
                     CopyAndUnzip(obyAction);
                     break;
                 
-                case (int)ActionExecutorEnum.CopyFile:
+                case (int)EnumSincAction.Copy:
                     CopyFile(obyAction);
                     break;               
                 
-                case (int)ActionExecutorEnum.Execute:
+                case (int)EnumSincAction.Execute:
                     Execute(obyAction);
                     break;                
                 
-                case (int)ActionExecutorEnum.SelfUpdate:
+                case (int)EnumSincAction.UpdateSinc:
                     Interaction.Shell(GetConsolePath() + "\\selfupdate.exe \"" + GetTempFolder() + obyAction.FileName + "\"", AppWinStyle.MaximizedFocus, true);
                     break;               
                 
-                case (int)ActionExecutorEnum.DeleteFile:
+                case (int)EnumSincAction.DeleteFile:
                     DeleteFile(obyAction);
                     break;                
                 
-                case (int)ActionExecutorEnum.StartService:
+                case (int)EnumSincAction.StartService:
                     int timeout_start;
                     if (int.TryParse(obyAction.Parameter2, out timeout_start) == false)
                         timeout_start = 1000;
                     StartService(obyAction.Parameter1, timeout_start);
                     break;               
 
-                case (int)ActionExecutorEnum.StopService:
+                case (int)EnumSincAction.StopService:
                     int timeout_stop;
                     if (int.TryParse(obyAction.Parameter2, out timeout_stop) == false)
                         timeout_stop = 1000;
                     StopService(obyAction.Parameter1, timeout_stop);
                     break;                
                                 
-                case (int)ActionExecutorEnum.ExecuteRegistry:
+                case (int)EnumSincAction.ExecuteRegistry:
                     ExecuteRegistry(obyAction);
                     break;   
                                
-                case (int)ActionExecutorEnum.RenameFile:
+                case (int)EnumSincAction.RenameFile:
                     RenameFile(obyAction);
                     break;               
 
-                case (int)ActionExecutorEnum.KillProcess:
+                case (int)EnumSincAction.KillProcess:
                     KillProcess(obyAction);
                     break;                
             }
@@ -172,7 +172,7 @@ namespace LorveVex
                 }
                 catch (Exception ex)
                 {
-                    lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.CopyErrorFile, ex, obyaction.Parameter1));
+                    lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.CopyngFile, ex, obyaction.Parameter1));
                 }               
             }
         }
@@ -218,7 +218,7 @@ namespace LorveVex
             }
             catch (Exception ex)
             {
-                lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.ExecutingFile, ex, obyaction.Parameter1));
+                lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.ShellStart, ex, obyaction.Parameter1));
             }
         }
         
@@ -259,7 +259,7 @@ namespace LorveVex
                 }
                 catch (Exception ex)
                 {
-                    lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.CreateFolder, ex, Destination));
+                    lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.CreatingDirectory, ex, Destination));
                 }
             }
         }
@@ -269,7 +269,7 @@ namespace LorveVex
             string fullfilename = GetTempFolder() + Parameter;
             if (System.IO.File.Exists(fullfilename) == false)
             {
-                lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.SourceFileNotFind, null, fullfilename));
+                lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.MissingFile, null, fullfilename));
                 FileName = "";
             }
             else
@@ -335,13 +335,13 @@ namespace LorveVex
                     }
                     catch (Exception ex)
                     {
-                        lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.UnzippingFile, ex, DestFile));
+                        lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.UnzippingFile, ex, DestFile));
                     }
                 }
             }
             catch (Exception ex)
             {
-                lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.OpenZipFile, ex, DestFile));
+                lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.OpeningArchive, ex, DestFile));
             }
             finally
             {
@@ -356,7 +356,7 @@ namespace LorveVex
 
         public string GetTempFolder()
         {
-            return CommonPath + @"TEMPFOLDER\";
+            return CommonPath + @"TempFolder\";
         }
 
         private static string GetExtractBase(string outFolder)
@@ -407,7 +407,7 @@ namespace LorveVex
             }
             catch (Exception ex)
             {
-                lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.WritingRegister, ex, "")); 
+                lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.WritingRegistry, ex, "")); 
             }
 
             //provo a scrivere sul file version.dat
@@ -432,7 +432,7 @@ namespace LorveVex
 
             catch (Exception ex)
             {
-                lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.WritingRegister, ex, "")); 
+                lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.WritingRegistry, ex, "")); 
                
             }
 
@@ -450,7 +450,7 @@ namespace LorveVex
                     File.Delete(strDelete);
                 } 
                 catch (Exception ex) { 
-                  lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.DeleteFile, ex, obyAction.Parameter1));
+                  lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.DeletingFile, ex, obyAction.Parameter1));
                 }
             }
         }
@@ -466,7 +466,7 @@ namespace LorveVex
             }
             catch (Exception ex)
             {
-                lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.StopService, ex, serviceName));
+                lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.StoppingService, ex, serviceName));
             }
         }
         
@@ -481,7 +481,7 @@ namespace LorveVex
             }
             catch (Exception ex)
             {
-                lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.StartService, ex, serviceName));
+                lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.StartingService, ex, serviceName));
             }
         }
 
@@ -492,7 +492,7 @@ namespace LorveVex
             try {
                 Interaction.Shell("REGEDIT.EXE /S \"" + _File + "\"", AppWinStyle.MinimizedFocus, Wait: true); 
             } catch(Exception ex) {
-                lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.ExecutingFile, ex, obyAction.FileName));
+                lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.ShellStart, ex, obyAction.FileName));
             }
         }
 
@@ -511,7 +511,7 @@ namespace LorveVex
 
                     File.Move(Source, Destination); 
                 } catch (Exception ex) {
-                   lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.RenameFile, ex, obyAction.Parameter1));
+                   lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.RenamingFile, ex, obyAction.Parameter1));
                 }
             }
             
@@ -526,7 +526,7 @@ namespace LorveVex
                     try { 
                         process.Kill();
                     } catch (Exception ex) {
-                        lstMessage.Add(new clsErrorMessage((int)ErrorMessageEnum.ProcessKill, ex, obyAction.Parameter1));
+                        lstMessage.Add(new clsErrorMessage((int)EnumLogMessage.KillingProcess, ex, obyAction.Parameter1));
                     }
                 }
             }

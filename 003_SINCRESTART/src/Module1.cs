@@ -30,8 +30,8 @@ namespace SINCRESTART
                 Thread.Sleep(1000);
             try
             {
-                Console.Write(GetConsolePath() + "\\BELLATRO.EXE -resume");
-                Interaction.Shell(GetConsolePath() + "\\BELLATRO.EXE -resume", AppWinStyle.MaximizedFocus, false, -1);
+                Console.Write(Path.Combine(GetConsolePath(), "BELLATRO.EXE") + " -resume");
+                Interaction.Shell(Path.Combine(GetConsolePath(), "BELLATRO.EXE") + " -resume", AppWinStyle.MaximizedFocus, false, -1);
             }
             catch (Exception ex3)
             {
@@ -53,7 +53,7 @@ namespace SINCRESTART
 
         public static string GetConsolePath()
         {
-            return Path.GetDirectoryName(Process.GetCurrentProcess().MainModule.FileName);
+            return AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar);
         }
 
         public static void SetDebugMode()
