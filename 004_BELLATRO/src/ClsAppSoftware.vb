@@ -63,6 +63,13 @@ Public Class ClsAppSoftware
     ''' </summary>
     Property IdTipoSoftware As Integer = 0
     ''' <summary>
+    ''' Tipo di avvio: programma installato o servizio web
+    ''' </summary>
+    Enum enumTipoApp
+        gwInstaller = 1
+        gwService = 2
+    End Enum
+    ''' <summary>
     ''' Nome chiave registry dove cercare la versione installata
     ''' </summary>
     Property RegistryKeyName As String

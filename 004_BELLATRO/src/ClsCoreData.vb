@@ -19,7 +19,7 @@ Public Class ClsCoreData
     Public Shared Property Lettura_Dimensione As Boolean = False 'True se si è attivo la richiesta se raccogliere le dimensioni delle cartelle dei software
 
     Public Shared BellaTroObject As New BellaTroShared.ClsBellaTro
-    Public Shared Status As EnumStatus = EnumStatus.NonConnesso
+    Public Shared Property Status As EnumStatus = EnumStatus.NonConnesso
     Public Shared Property ApplicationListner As New EventListner
     Public Shared Property ApplicationSetting As New ClsApplicationSetting
     Public Shared Debugmode As Boolean
@@ -301,5 +301,8 @@ Public Class ClsCoreData
         ErroreInstallazione = 6
         ServizioNonAvviato = 7
         AggiornamentoInCorso = 8
+        ErroreOTA = 9
+        ErroreAggiornamentoBELLATRO = 10
+        AggiornamentoSuccessivo = 11
     End Enum
 End Class

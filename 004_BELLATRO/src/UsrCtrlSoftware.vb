@@ -1,6 +1,6 @@
 Option Compare Text
 Imports BellaTroShared
-Imports BellaTroShared.clsCommandMsg
+Imports BELLATRO.clsCommandMsg
 
 Public Class UsrCtrlSoftware
 
@@ -107,10 +107,10 @@ Public Class UsrCtrlSoftware
                 ' default cursor on the picture.
                 If Software.DaAvviare = True Then
                     Select Case Software.IdTipoSoftware
-                        Case BellaTroShared.ClsAppSoftware.enumTipoApp.gwInstaller
+                        Case BELLATRO.ClsAppSoftware.enumTipoApp.gwInstaller
                             SoftwareAzione.ImageType = BELLATRO.UsrCtllargeButton.EnumImageType.Avvia
                             SoftwareImage.Cursor = Cursors.Hand
-                        Case BellaTroShared.ClsAppSoftware.enumTipoApp.gwService
+                        Case BELLATRO.ClsAppSoftware.enumTipoApp.gwService
                             SoftwareAzione.ImageType = BELLATRO.UsrCtllargeButton.EnumImageType.AvviaWeb
                             SoftwareImage.Cursor = Cursors.Hand
                         Case Else
@@ -231,10 +231,10 @@ Public Class UsrCtrlSoftware
     ''' nothing.
     ''' </summary>
     Public Sub SendAnalytics(Action As String)
-        Dim Url As String = BellaTroShared.ClsCoreData.URL_ANALYTICS
+        Dim Url As String = BELLATRO.ClsCoreData.URL_ANALYTICS
         If String.IsNullOrEmpty(Url) Then Return
         If String.IsNullOrEmpty(Action) Then Return
-        Url = Url.Replace("[usrid]", BellaTroShared.ClsCoreData.ApplicationSetting.UsrID)
+        Url = Url.Replace("[usrid]", BELLATRO.ClsCoreData.ApplicationSetting.UsrID)
         Url = Url.Replace("[action]", Action)
         Url = Url.Replace("[software]", Software.SoftwareName)
 

@@ -64,7 +64,7 @@ Namespace My
 
             props.Add("authorizedGroup", l)
 
-            channel = New IpcChannel(props, New BinaryClientFormatterSinkProvider(props, Nothing), New BinaryServerFormatterSinkProvider(props, Nothing))
+            channel = New IpcChannel(props, New BinaryClientFormatterSinkProvider(), New BinaryServerFormatterSinkProvider())
             ChannelServices.RegisterChannel(channel, False)
         End Sub
 
