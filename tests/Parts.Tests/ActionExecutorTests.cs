@@ -9,7 +9,7 @@ using LorveVex;
 using Microsoft.Win32;
 using Xunit;
 
-namespace BellaTro.Tests
+namespace BellaTroParts.Tests
 {
     /// <summary>Each action on a package laid out as the program lays it: its files in the common data folder's TempFolder.</summary>
     public class ActionExecutorTests : IDisposable

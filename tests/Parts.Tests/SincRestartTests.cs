@@ -4,7 +4,7 @@ using System.IO;
 using System.Threading;
 using Xunit;
 
-namespace BellaTro.Tests
+namespace BellaTroParts.Tests
 {
     public class SincRestartTests
     {

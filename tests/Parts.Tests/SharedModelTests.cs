@@ -4,7 +4,7 @@ using System.Linq;
 using BellaTroShared;
 using Xunit;
 
-namespace BellaTro.Tests
+namespace BellaTroParts.Tests
 {
     public class SharedModelTests
     {
