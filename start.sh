@@ -1,11 +1,40 @@
 #!/usr/bin/env bash
-# Starts BELLATRO here (after `dotnet build BellaTro.slnx`): its data in the common data folder, MONO_IOMAP
-# for the program's Windows paths, and Xvfb when there is no display. Arguments go to the program (-resume).
+# Starts BELLATRO here (after `dotnet build BellaTro.slnx`), with what a Windows machine would give it:
+# - its data in the common data folder;
+# - the update site stand-in (stubs/site/serve.sh) on 127.0.0.1:8099, named by the registry value
+#   HKLM\Software\ZENBETO\BELLATRO2 DOWNLOADURL (Mono keeps the registry in /etc/mono/registry);
+# - the sample software installed as their installers leave them (HKLM\SOFTWARE\ZENBETO\<name> "path", and
+#   VERSION.DAT in that folder): EDITORPRO 1.0.0 (1.1.0 is on the site), CALCOLO 2.0.0; NUOVO is not installed;
+# - MONO_IOMAP for the program's Windows paths, and Xvfb when there is no display.
+# Arguments go to the program (-resume).
 set -e
 cd "$(dirname "$0")"
+root="$(pwd)"
 export MONO_IOMAP=all
 mkdir -p /usr/share/BELLATRO
 [ -f /usr/share/BELLATRO/data.zip ] || cp bin/data.zip /usr/share/BELLATRO/data.zip
+
+registry() { # KEY (under HKLM, lower case) NAME VALUE
+    mkdir -p "/etc/mono/registry/LocalMachine/$1"
+    echo "<values><value name=\"$2\" type=\"string\">$3</value></values>" > "/etc/mono/registry/LocalMachine/$1/values.xml"
+}
+registry software/zenbeto/bellatro2 DOWNLOADURL http://127.0.0.1:8099/
+if ! (exec 3<>/dev/tcp/127.0.0.1/8099) 2>/dev/null; then
+    stubs/site/serve.sh "$root/bin/site" 8099 &
+    sleep 1
+fi
+install() { # NAME VERSION
+    if [ ! -d "$root/bin/installed/$1" ]; then
+        mkdir -p "$root/bin/installed/$1"
+        printf '%s' "$2" > "$root/bin/installed/$1/VERSION.DAT"
+        printf '#!/bin/sh\necho "%s started" >> "%s/started.log"\n' "$1" "$root/bin/installed/$1" > "$root/bin/installed/$1/$(echo "$1" | tr A-Z a-z).sh"
+        chmod +x "$root/bin/installed/$1/"*.sh
+        registry "software/zenbeto/$(echo "$1" | tr A-Z a-z)" path "$root/bin/installed/$1"
+    fi
+}
+install EDITORPRO 1.0.0
+install CALCOLO 2.0.0
+
 if [ -z "${DISPLAY:-}" ]; then
     exec xvfb-run -a -s "-screen 0 1280x900x24" mono bin/BELLATRO.exe "$@"
 fi

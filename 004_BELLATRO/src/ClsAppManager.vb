@@ -32,7 +32,7 @@ Public Class ClsAppManager
     Public Shared Sub CheckNewSincVersion()
         Status = CheckUpdateStatus()
         Select Case Status
-            Case EnumStatus.NonConnesso, EnumStatus.ServizioNonAvviato, EnumStatus.VersioniDaAggiornare
+            Case EnumStatus.NonConnesso, EnumStatus.ServizioNonAvviato, EnumStatus.VersioniDaAggiornare, EnumStatus.ApplicativoDaAggiornare, EnumStatus.VersioniEdApplicativoDaAggiornare
                 Call CaricamentiIniziali()
                 Call ExcuteAction(EnumCommandMsg.UpdateContent)
             Case Else

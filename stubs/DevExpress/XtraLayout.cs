@@ -50,8 +50,9 @@ namespace DevExpress.XtraLayout
         LayoutVisibility visibility;
         internal LayoutControlGroup ParentGroup;
 
+        string text;
         public string Name { get; set; }
-        public string Text { get; set; }
+        public string Text { get { return text; } set { text = value; Owner?.Relayout(); } }
         public bool TextVisible { get; set; } = true;
         public Size TextSize { get; set; }
         public Point Location { get; set; }

@@ -24,6 +24,9 @@ Public Module ProgramData
         If Directory.Exists(DataDir) Then Directory.Delete(DataDir, True)
         Directory.CreateDirectory(DataDir)
         If WithData Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data.zip"), Path.Combine(DataDir, "data.zip"))
+        ' What the previous test's start left in the program's shared state.
+        BellaTroObject = New BellaTroShared.ClsBellaTro
+        Status = ClsCoreData.EnumStatus.NonConnesso
         Errors.Clear()
         ClsApplicationProcedure.ShowErrorAction = Sub(p) Errors.Add(p)
         Registry.SetValue("HKEY_LOCAL_MACHINE\Software\ZENBETO\BELLATRO2", "DOWNLOADURL", "")
