@@ -5,12 +5,14 @@
 #   HKLM\Software\ZENBETO\BELLATRO2 DOWNLOADURL (Mono keeps the registry in /etc/mono/registry);
 # - the sample software installed as their installers leave them (HKLM\SOFTWARE\ZENBETO\<name> "path", and
 #   VERSION.DAT in that folder): EDITORPRO 1.0.0 (1.1.0 is on the site), CALCOLO 2.0.0; NUOVO is not installed;
+# - the service control manager stand-in (bin/mono_path: System.ServiceProcess through MONO_PATH, and `net`
+#   on the PATH) with the program's Windows service stand-in started;
 # - MONO_IOMAP for the program's Windows paths, and Xvfb when there is no display.
 # Arguments go to the program (-resume).
 set -e
 cd "$(dirname "$0")"
 root="$(pwd)"
-export MONO_IOMAP=all
+export MONO_IOMAP=all MONO_PATH="$root/bin/mono_path" PATH="$root/bin/mono_path:$PATH"
 mkdir -p /usr/share/BELLATRO
 [ -f /usr/share/BELLATRO/data.zip ] || cp bin/data.zip /usr/share/BELLATRO/data.zip
 
@@ -24,14 +26,16 @@ if ! (exec 3<>/dev/tcp/127.0.0.1/8099) 2>/dev/null; then
     sleep 1
 fi
 install() { # NAME VERSION
-    if [ ! -d "$root/bin/installed/$1" ]; then
-        mkdir -p "$root/bin/installed/$1"
-        printf '%s' "$2" > "$root/bin/installed/$1/VERSION.DAT"
-        printf '#!/bin/sh\necho "%s started" >> "%s/started.log"\n' "$1" "$root/bin/installed/$1" > "$root/bin/installed/$1/$(echo "$1" | tr A-Z a-z).sh"
-        chmod +x "$root/bin/installed/$1/"*.sh
-        registry "software/zenbeto/$(echo "$1" | tr A-Z a-z)" path "$root/bin/installed/$1"
+    local folder="$root/bin/installed/$1" key="software/zenbeto/$(echo "$1" | tr A-Z a-z)"
+    if [ ! -d "$folder" ]; then
+        mkdir -p "$folder"
+        printf '%s' "$2" > "$folder/VERSION.DAT"
+        printf '#!/bin/sh\necho "%s started" >> "%s/started.log"\n' "$1" "$folder" > "$folder/$(echo "$1" | tr A-Z a-z).sh"
+        chmod +x "$folder/"*.sh
     fi
+    [ -f "/etc/mono/registry/LocalMachine/$key/values.xml" ] || registry "$key" path "$folder"
 }
+net start BELLATROSERVICE >/dev/null 2>&1 || true
 install EDITORPRO 1.0.0
 install CALCOLO 2.0.0
 

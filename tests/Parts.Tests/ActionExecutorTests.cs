@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.ServiceProcess;
 using BellaTroShared;
 using ICSharpCode.SharpZipLib.Zip;
 using LorveVex;
@@ -119,6 +120,26 @@ namespace BellaTroParts.Tests
 
             Assert.Empty(Run(EnumSincAction.KillProcess, "", "bellatrokilltst"));
             Assert.True(sleeping.WaitForExit(5000));
+        }
+
+        [Fact]
+        public void StartServiceAndStopServiceActOnAServiceOfTheManager()
+        {
+            ServiceController sample = new ServiceController("SAMPLESERVICE");
+
+            Assert.Empty(Run(EnumSincAction.StartService, "", "SAMPLESERVICE", "5000"));
+            Assert.Equal(ServiceControllerStatus.Running, sample.Status);
+            Assert.Empty(Run(EnumSincAction.StopService, "", "SAMPLESERVICE", "5000"));
+            Assert.Equal(ServiceControllerStatus.Stopped, sample.Status);
+        }
+
+        [Fact]
+        public void StartingAMissingServiceComesBackAsAnError()
+        {
+            clsErrorMessage error = Assert.Single(Run(EnumSincAction.StartService, "", "NOSUCHSERVICE"));
+
+            Assert.Equal((int)EnumLogMessage.StartingService, error.MessageCode);
+            Assert.Equal("NOSUCHSERVICE", error.Parameter);
         }
 
         [Fact]

@@ -7,6 +7,7 @@ Public Class ConnectedTests
 
     Public Sub New()
         ProgramData.Prepare()
+        ProgramData.StartService()
         Site = New Site
         ProgramData.Install("EDITORPRO", "1.0.0")
         ProgramData.Install("CALCOLO", "2.0.0")
@@ -25,7 +26,7 @@ Public Class ConnectedTests
     Public Sub TheStartReachesTheSiteAndEachTileShowsItsVersionsAndAction()
         ProgramData.Start()
 
-        Assert.Equal(ClsCoreData.EnumStatus.ServizioNonAvviato, Status)
+        Assert.Equal(ClsCoreData.EnumStatus.ConnessoConAggiornamenti, Status)
         Assert.True(File.Exists(Path.Combine(ProgramData.DataDir, "BELLATRO.XML")))
         Using frm = ProgramData.ShowMain()
             Assert.Equal("1.0.0", Tile(frm, "EDITORPRO").SoftwareActualVersionValue.Text)
@@ -72,7 +73,7 @@ Public Class ConnectedTests
         Assert.Equal("2026.2", UltimaVersione)
         Assert.Equal(File.ReadAllBytes(Path.Combine(Site.Folder, "data.zip")), File.ReadAllBytes(Path.Combine(ProgramData.DataDir, "data.zip")))
         Assert.Contains(clsCommandMsg.EnumCommandMsg.UpdateContent, commands)
-        Assert.Equal(ClsCoreData.EnumStatus.ServizioNonAvviato, Status)
+        Assert.Equal(ClsCoreData.EnumStatus.ConnessoConAggiornamenti, Status)
     End Sub
 
     <Fact>

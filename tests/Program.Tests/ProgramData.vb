@@ -4,8 +4,8 @@ Imports Xunit.Sdk
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Lays out the program's data as the program finds it in develop mode (Develop.txt beside the program:
-''' the data folder GWSINCDATA beside the program's folder) and starts it through its own startup.
+''' Lays out the program's data as the program and its service find it, in the common data folder, and starts
+''' the program through its own startup.
 ''' </summary>
 Public Module ProgramData
 
@@ -13,14 +13,12 @@ Public Module ProgramData
 
     Public ReadOnly Property DataDir As String
         Get
-            ' The program appends "..\GWSINCDATA" to its base folder.
-            Return Path.GetFullPath(AppDomain.CurrentDomain.BaseDirectory & Path.Combine("..", "GWSINCDATA"))
+            Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "BELLATRO")
         End Get
     End Property
 
     ''' <summary>A fresh data folder holding data.zip, and the program's error messages collected instead of shown.</summary>
     Public Sub Prepare(Optional WithData As Boolean = True)
-        File.WriteAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Develop.txt"), "")
         If Directory.Exists(DataDir) Then Directory.Delete(DataDir, True)
         Directory.CreateDirectory(DataDir)
         If WithData Then File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data.zip"), Path.Combine(DataDir, "data.zip"))
@@ -37,7 +35,11 @@ Public Module ProgramData
         Dim folder As String = Path.Combine(Path.GetTempPath(), "bellatro-" & RegistryName)
         Directory.CreateDirectory(folder)
         File.WriteAllText(Path.Combine(folder, "VERSION.DAT"), Version)
-        Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ZENBETO\" & RegistryName, "path", folder)
+        Using key = Registry.LocalMachine.CreateSubKey("SOFTWARE\ZENBETO\" & RegistryName)
+            key.SetValue("path", folder)
+            ' Written to disk now, for the service's process to read.
+            key.Flush()
+        End Using
         Return folder
     End Function
 
@@ -46,6 +48,57 @@ Public Module ProgramData
             Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\ZENBETO\" & name, False)
         Next
     End Sub
+
+    Public Sub StartService()
+        Dim service As New ServiceProcess.ServiceController("BELLATROSERVICE")
+        If service.Status <> ServiceProcess.ServiceControllerStatus.Running Then service.Start()
+        service.WaitForStatus(ServiceProcess.ServiceControllerStatus.Running, TimeSpan.FromSeconds(10))
+        ' The service is ready when its IPC port answers.
+        Threading.Thread.Sleep(1500)
+    End Sub
+
+    Public Sub StopService()
+        Dim service As New ServiceProcess.ServiceController("BELLATROSERVICE")
+        If service.Status = ServiceProcess.ServiceControllerStatus.Running Then service.Stop()
+        service.WaitForStatus(ServiceProcess.ServiceControllerStatus.Stopped, TimeSpan.FromSeconds(10))
+    End Sub
+
+    Public ReadOnly Property ServicePid As Integer
+        Get
+            Return CInt(File.ReadAllText(Path.Combine(Path.GetTempPath(), "bellatro-services", "BELLATROSERVICE.pid")).Trim())
+        End Get
+    End Property
+
+    ''' <summary>A version package as the site serves it: the version's XML with its actions, and the files they use.</summary>
+    Public Function MakePackage(Version As BellaTroShared.clsVersion, ParamArray Files As String()) As Byte()
+        Using stream As New MemoryStream
+            Using zip As New ICSharpCode.SharpZipLib.Zip.ZipOutputStream(stream)
+                zip.PutNextEntry(New ICSharpCode.SharpZipLib.Zip.ZipEntry(Version.GetXmlFIleName()))
+                Dim xml As New Xml.Serialization.XmlSerializer(GetType(BellaTroShared.clsVersion))
+                Dim serialized As New MemoryStream
+                xml.Serialize(serialized, Version)
+                zip.Write(serialized.ToArray(), 0, CInt(serialized.Length))
+                For Each name In Files
+                    zip.PutNextEntry(New ICSharpCode.SharpZipLib.Zip.ZipEntry(name))
+                    Dim data = Text.Encoding.UTF8.GetBytes(name & " of " & Version.RegistryName & " " & Version.Version)
+                    zip.Write(data, 0, data.Length)
+                Next
+            End Using
+            Return stream.ToArray()
+        End Using
+    End Function
+
+    Public Function Action(Id As BellaTroShared.EnumSincAction, FileName As String, Optional Parameter1 As String = "", Optional LocalExecution As Boolean = False) As BellaTroShared.clsAction
+        Return New BellaTroShared.clsAction With {.IdAction = Id, .FileName = FileName, .Parameter1 = Parameter1, .LocalExecution = LocalExecution}
+    End Function
+
+    ''' <summary>The calls that the REGEDIT.EXE stand-in recorded: the calling process and its arguments.</summary>
+    Public ReadOnly Property RegeditLog As String
+        Get
+            Dim log = Path.Combine(Path.GetTempPath(), "bellatro-trace", "regedit.log")
+            Return If(File.Exists(log), File.ReadAllText(log), "")
+        End Get
+    End Property
 
     Public Sub Start()
         ClsApplicationProcedure.ApplicationStartup()
