@@ -2,22 +2,20 @@ Imports System.Xml.Linq
 Imports ICSharpCode.SharpZipLib.Zip
 
 ''' <summary>
-''' The update site stand-in for the tests: a folder served over HTTP on 127.0.0.1 by Python's http.server,
-''' holding PARAMETRI, the sample descriptor BELLATRO.XML and data.zip; the registry's DOWNLOADURL names it.
+''' The update site stand-in (stubs/site/serve.py) serving a folder of its own on 127.0.0.1: PARAMETRI, the
+''' sample descriptor BELLATRO.XML, the sample packages and data.zip; the registry's DOWNLOADURL names it.
 ''' </summary>
 Public Class Site
     Implements IDisposable
 
-    Public Const Port As Integer = 8199
+    Public Const Port As Integer = 8099
     Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "bellatro-site-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Server As Process
 
     Public Sub New()
-        Directory.CreateDirectory(Folder)
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "site", "BELLATRO.XML"), Path.Combine(Folder, "BELLATRO.XML"))
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data.zip"), Path.Combine(Folder, "data.zip"))
-        SetParameters("2026.1", "2026-12-01T00:00:00")
-        Server = Process.Start(New ProcessStartInfo("python3", $"-m http.server {Port} --bind 127.0.0.1") With {.WorkingDirectory = Folder, .UseShellExecute = False, .RedirectStandardError = True, .RedirectStandardOutput = True})
+        Dim serve = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "site", "serve.py")
+        Dim dataZip = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data.zip")
+        Server = Process.Start(New ProcessStartInfo("python3", $"""{serve}"" ""{Folder}"" {Port} ""{dataZip}""") With {.UseShellExecute = False})
         For i = 1 To 50
             Try
                 Using c As New Net.Sockets.TcpClient("127.0.0.1", Port)
@@ -57,9 +55,10 @@ Public Class Site
         End Using
     End Sub
 
+    ''' <summary>The requests the site received, analytics included.</summary>
     Public ReadOnly Property Requests As String
         Get
-            Return Server.StandardError.ReadToEnd()
+            Return File.ReadAllText(Path.Combine(Folder, "requests.log"))
         End Get
     End Property
 

@@ -11,7 +11,7 @@ Public Class StartTests
         Assert.Equal("Aggiorna", ClsApplicationProcedure.Traduzione("AGGIORNA"))
         Assert.Equal("File mancante.", ClsApplicationProcedure.Traduzione("ERRORE12"))
         Assert.Equal(Color.FromArgb(20, 160, 60).ToArgb(), Color_BtnAvvia.ToArgb())
-        Assert.Equal({"CALCOLO", "EDITORPRO", "NUOVO", "PORTALE"}, gc_software.Keys.OrderBy(Function(k) k).ToArray())
+        Assert.Equal({"BELLATRO", "CALCOLO", "EDITORPRO", "NUOVO", "PORTALE"}, gc_software.Keys.OrderBy(Function(k) k).ToArray())
         Assert.Equal({"AGGIORNAMENTI", "TUTTI", "UTILITA"}, gc_gruppi.Keys.OrderBy(Function(k) k).ToArray())
         Assert.Equal(ClsCoreData.EnumStatus.NonConnesso, Status)
         Using frm = ProgramData.ShowMain()
