@@ -8,7 +8,7 @@
 #   the program itself (BELLATRO, its folder bin/, 1.0.0: 1.0.1 is on the site, a self-update);
 # - the service control manager stand-in (bin/mono_path: System.ServiceProcess through MONO_PATH, and `net`
 #   on the PATH) with the program's Windows service stand-in started;
-# - the stand-ins in stubs/windows: REGEDIT.EXE on the PATH, the product's selfupdate.exe beside the program;
+# - the stand-ins in stubs/windows: REGEDIT.EXE on the PATH (the build puts the product's selfupdate.exe beside the program);
 # - MONO_IOMAP for the program's Windows paths, and Xvfb when there is no display.
 # Arguments go to the program (-resume).
 set -e
@@ -38,7 +38,6 @@ install() { # NAME VERSION
     [ -f "/etc/mono/registry/LocalMachine/$key/values.xml" ] || registry "$key" path "$folder"
 }
 net start BELLATROSERVICE >/dev/null 2>&1 || true
-cp stubs/windows/selfupdate.exe bin/
 install EDITORPRO 1.0.0
 install CALCOLO 2.0.0
 [ -f /etc/mono/registry/LocalMachine/software/zenbeto/bellatro/values.xml ] || registry software/zenbeto/bellatro path "$root/bin"

@@ -64,10 +64,16 @@ namespace System.ServiceProcess
             get
             {
                 string command = Command;
-                string pid = File.Exists(PidFile) ? File.ReadAllText(PidFile).Trim() : "";
-                string stat = "/proc/" + pid + "/stat";
-                if (pid != "" && File.Exists(stat) && !File.ReadAllText(stat).Split(')').Last().TrimStart().StartsWith("Z"))
-                    return ServiceControllerStatus.Running;
+                try
+                {
+                    string pid = File.Exists(PidFile) ? File.ReadAllText(PidFile).Trim() : "";
+                    if (pid != "" && !File.ReadAllText("/proc/" + pid + "/stat").Split(')').Last().TrimStart().StartsWith("Z"))
+                        return ServiceControllerStatus.Running;
+                }
+                catch (IOException)
+                {
+                    // The process has ended.
+                }
                 return ServiceControllerStatus.Stopped;
             }
         }

@@ -25,10 +25,17 @@ PARAMETRI = '[{"IDParametro":"ULTIMA_VERSIONE","ValoreStringa":"2026.1"},' \
 def pack(folder):
     data = io.BytesIO()
     with zipfile.ZipFile(data, 'w', zipfile.ZIP_DEFLATED) as package:
-        for name in sorted(os.listdir(folder)):
-            path = os.path.join(folder, name)
-            package.writestr(name, pack(path) if os.path.isdir(path) else open(path, 'rb').read())
+        add(package, folder, '')
     return data.getvalue()
+
+
+def add(package, folder, prefix):
+    for name in sorted(os.listdir(folder)):
+        path = os.path.join(folder, name)
+        if os.path.isdir(path) and not name.endswith('.zip'):
+            add(package, path, prefix + name + '/')
+        else:
+            package.writestr(prefix + name, pack(path) if os.path.isdir(path) else open(path, 'rb').read())
 
 
 def main():

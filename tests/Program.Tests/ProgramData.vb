@@ -33,6 +33,7 @@ Public Module ProgramData
     ''' <summary>Installs a sample software as its installer does: the registry's path and VERSION.DAT in that folder.</summary>
     Public Function Install(RegistryName As String, Version As String) As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), "bellatro-" & RegistryName)
+        If Directory.Exists(folder) Then Directory.Delete(folder, True)
         Directory.CreateDirectory(folder)
         File.WriteAllText(Path.Combine(folder, "VERSION.DAT"), Version)
         Using key = Registry.LocalMachine.CreateSubKey("SOFTWARE\ZENBETO\" & RegistryName)
@@ -49,9 +50,14 @@ Public Module ProgramData
         Next
     End Sub
 
+    ''' <summary>
+    ''' A service just started: Mono's registry is files that a process reads once, so a service that was
+    ''' already running would not see the installs that the test has just made.
+    ''' </summary>
     Public Sub StartService()
+        StopService()
         Dim service As New ServiceProcess.ServiceController("BELLATROSERVICE")
-        If service.Status <> ServiceProcess.ServiceControllerStatus.Running Then service.Start()
+        service.Start()
         service.WaitForStatus(ServiceProcess.ServiceControllerStatus.Running, TimeSpan.FromSeconds(10))
         ' The service is ready when its IPC port answers.
         Threading.Thread.Sleep(1500)
@@ -104,13 +110,19 @@ Public Module ProgramData
         ClsApplicationProcedure.ApplicationStartup()
     End Sub
 
-    ''' <summary>The main window as My.Application shows it.</summary>
+    ''' <summary>The main window as My.Application shows it: the form's default instance.</summary>
     Public Function ShowMain() As FrmMain
-        Dim frm As New FrmMain
+        Dim frm As FrmMain = Global.BELLATRO.My.MyProject.Forms.FrmMain
         frm.Show()
         Pump()
         Return frm
     End Function
+
+    ''' <summary>A click as the user makes it, and what it queues.</summary>
+    Public Sub Click(Target As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
+        Pump()
+    End Sub
 
     Public Sub Pump()
         For i = 1 To 20
