@@ -20,6 +20,9 @@ namespace BellaTroShared
         public string UrlAnalytics { get; set; }
         public int Order { get; set; }
         public List<clsVersion> VersionList { get; set; } = new List<clsVersion>();
+        public List<clsText> TextList { get; set; } = new List<clsText>();
+        public List<clsImage> ImageList { get; set; } = new List<clsImage>();
+        public List<clsColor> ColorList { get; set; } = new List<clsColor>();
     }
 
     /// <summary>A version package of a software; also the XML file inside the package and PendingUpdate.xml.</summary>

@@ -834,7 +834,7 @@ Public Class ApplicationFunction
 
     End Sub
     Public Shared Function GetSoftwareData(ByVal registryname As String) As clsSoftwareData
-        For Each data In ApplicationFunction.SoftwareDataList
+        For Each data As clsSoftwareData In ApplicationFunction.SoftwareDataList
             If data.Software.RegistryName = registryname Then
                 Return data
             End If

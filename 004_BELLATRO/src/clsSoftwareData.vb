@@ -106,6 +106,14 @@ Public Class clsSoftwareData
         End If
     End Sub
     ''' <summary>
+    ''' La lingua corrente di ApplicationFunction, il codice con cui si confrontano le lingue.
+    ''' </summary>
+    Private Shared ReadOnly Property LinguaCorrente As String
+        Get
+            Return ApplicationFunction.LinguaCorrente
+        End Get
+    End Property
+    ''' <summary>
     ''' Entries for the current language or with no language are applied in list order, so a later
     ''' entry overwrites an earlier one with the same Id.
     ''' </summary>

@@ -157,5 +157,6 @@ namespace DevExpress.LookAndFeel
     {
         public LookAndFeelStyle Style { get; set; }
         public bool UseDefaultLookAndFeel { get; set; } = true;
+        public string SkinName { get; set; }
     }
 }
