@@ -124,6 +124,15 @@ Public Module ProgramData
         Pump()
     End Sub
 
+    ''' <summary>What another process does comes a moment later: True once the condition holds, within 5 s.</summary>
+    Public Function WaitFor(Condition As Func(Of Boolean)) As Boolean
+        For i = 1 To 50
+            If Condition() Then Return True
+            Threading.Thread.Sleep(100)
+        Next
+        Return Condition()
+    End Function
+
     Public Sub Pump()
         For i = 1 To 20
             Application.DoEvents()

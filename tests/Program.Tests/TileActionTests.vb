@@ -18,14 +18,6 @@ Public Class TileActionTests
         Site.Dispose()
     End Sub
 
-    Private Function WaitFor(Condition As Func(Of Boolean)) As Boolean
-        For i = 1 To 50
-            If Condition() Then Return True
-            Threading.Thread.Sleep(100)
-        Next
-        Return Condition()
-    End Function
-
     <Fact>
     Public Sub LaunchingAnInstalledProgramRunsItFromItsFolderAndSendsTheAnalytics()
         ProgramData.Start()
@@ -36,8 +28,8 @@ Public Class TileActionTests
             ProgramData.Click(tile.SoftwareAzione.SimpleButton1)
         End Using
 
-        Assert.True(WaitFor(Function() File.Exists(Path.Combine(CalcoloDir, "started.log"))))
-        Assert.True(WaitFor(Function() Site.Requests.Contains("GET /analytics?action=Avvia&software=Calcolo%20Impianti&user=" & ApplicationSetting.UsrID)))
+        Assert.True(ProgramData.WaitFor(Function() File.Exists(Path.Combine(CalcoloDir, "started.log"))))
+        Assert.True(ProgramData.WaitFor(Function() Site.Requests.Contains("GET /analytics?action=Avvia&software=Calcolo%20Impianti&user=" & ApplicationSetting.UsrID)))
     End Sub
 
     <Fact>
@@ -49,7 +41,7 @@ Public Class TileActionTests
             ProgramData.Click(tile.BtnSoftwareDettagli)
         End Using
 
-        Assert.True(WaitFor(Function() Site.Requests.Contains("GET /analytics?action=UrlSito&software=Calcolo%20Impianti")))
+        Assert.True(ProgramData.WaitFor(Function() Site.Requests.Contains("GET /analytics?action=UrlSito&software=Calcolo%20Impianti")))
         ' This Mono never hands an address to the desktop's opener: the program shows the failure.
         Assert.IsType(Of ComponentModel.Win32Exception)(Assert.Single(ProgramData.Errors))
     End Sub

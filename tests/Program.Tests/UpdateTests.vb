@@ -27,14 +27,6 @@ Public Class UpdateTests
         Return ProgramData.Find(Of UsrCtrlSoftware)(frm).Single(Function(t) t.Software.RegistryName = "EDITORPRO")
     End Function
 
-    Private Function WaitFor(Condition As Func(Of Boolean)) As Boolean
-        For i = 1 To 50
-            If Condition() Then Return True
-            Threading.Thread.Sleep(100)
-        Next
-        Return Condition()
-    End Function
-
     <Fact>
     Public Sub UpdatingTheSelectedSoftwareDownloadsAndAppliesItsPackage()
         ProgramData.Start()
@@ -51,7 +43,7 @@ Public Class UpdateTests
         Assert.StartsWith(ProgramData.ServicePid & vbTab & "/S ", ProgramData.RegeditLog.Substring(before.Length))
         Assert.False(File.Exists(Path.Combine(ApplicationInfo.ApplicationDownloadDir, "EDITORPRO_1.1.0.zip")))
         Assert.Equal(ClsCoreData.EnumStatus.ConnessoEAggiornato, Status)
-        Assert.True(WaitFor(Function() Site.Requests.Contains("GET /analytics?download=EDITORPRO&version=1.1.0")), Site.Requests)
+        Assert.True(ProgramData.WaitFor(Function() Site.Requests.Contains("GET /analytics?download=EDITORPRO&version=1.1.0")), Site.Requests)
     End Sub
 
     <Fact>
@@ -171,7 +163,7 @@ Public Class UpdateTests
         Dim log = File.ReadAllText(Path.Combine(Path.GetTempPath(), "bellatro-trace", "selfupdate.log")).Substring(before.Length)
         Assert.EndsWith("TempFolder\program.upd" & vbLf, log)
         Dim relaunched As Process = Nothing
-        Assert.True(WaitFor(Function()
+        Assert.True(ProgramData.WaitFor(Function()
                                 relaunched = Process.GetProcesses().FirstOrDefault(Function(p) CommandLine(p).EndsWith("BELLATRO.EXE -resume"))
                                 Return relaunched IsNot Nothing
                             End Function))
