@@ -11,7 +11,10 @@ Public Class BrowseTests
         ProgramData.Start()
         Using frm = ProgramData.ShowMain()
 
-            ClsApplicationProcedure.ExcuteAction(EnumCommandMsg.GroupChange, "UTILITA")
+            ' A click on the group's tile in the menu (70 high, below a padding of 5).
+            Dim grid = ProgramData.Find(Of DevExpress.XtraGrid.GridControl)(frm.UsrctrlMenu1).Single()
+            Dim row = CType(grid.DataSource, List(Of ClsMenuItem)).FindIndex(Function(m) m.Key = "UTILITA")
+            GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(grid, {New MouseEventArgs(MouseButtons.Left, 1, 35, 5 + row * 70 + 35, 0)})
 
             Assert.Equal({"CALCOLO", "PORTALE"}, ProgramData.VisibleTiles(frm))
         End Using

@@ -49,7 +49,9 @@ Public Class ConnectedTests
                                   d.Root.Descendants("clsVersion").Last(Function(v) v.Element("RegistryName").Value = "EDITORPRO").Element("Version").Value = "1.2.0"
                               End Sub)
 
-        ClsAppManager.CheckNewSincVersion()
+        Using frm = ProgramData.ShowMain()
+            ProgramData.Click(frm.UsrCtrlTopBar1.BtnAggiornamenti)
+        End Using
 
         Assert.Equal(New Date(2026, 12, 10), BellaTroObject.LastUpdate)
         Assert.Equal(File.ReadAllText(Path.Combine(Site.Folder, "BELLATRO.XML")), File.ReadAllText(Path.Combine(ProgramData.DataDir, "BELLATRO.XML")))

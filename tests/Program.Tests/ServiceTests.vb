@@ -28,7 +28,7 @@ Public Class ServiceTests
             Dim topBar = frm.UsrCtrlTopBar1
             Assert.Equal(LayoutVisibility.Always, topBar.LayoutControl1.GetItemByControl(topBar.BtnRiavviaServizio).Visibility)
 
-            ClsAppManager.RiavviaServizio()
+            ProgramData.Click(topBar.BtnRiavviaServizio)
 
             Assert.Equal(ServiceProcess.ServiceControllerStatus.Running, New ServiceProcess.ServiceController("BELLATROSERVICE").Status)
             Assert.Equal(ClsCoreData.EnumStatus.ConnessoConAggiornamenti, Status)

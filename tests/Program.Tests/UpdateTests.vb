@@ -49,12 +49,13 @@ Public Class UpdateTests
     <Fact>
     Public Sub UpdatingWithNothingSelectedShowsTheProgramsMessage()
         ProgramData.Start()
-        gc_software("EDITORPRO").SelezionatoPerAggiornamento = False
         Using frm = ProgramData.ShowMain()
+            Tile(frm).CheckEdit1.Checked = False
 
             ProgramData.Click(frm.UsrCtrlTopBar1.BtnAvviaAggiornamenti)
         End Using
 
+        Assert.False(gc_software("EDITORPRO").SelezionatoPerAggiornamento)
         Assert.Contains(ClsApplicationProcedure.Traduzione("NESSUNSOFTWARESELEZIONATO"), ProgramData.Errors)
         Assert.Equal("1.0.0", Installed())
     End Sub
