@@ -78,8 +78,6 @@ namespace BellaTroShared
     [Serializable]
     public class clsErrorMessage
     {
-        public clsErrorMessage() { }
-
         public clsErrorMessage(int MessageCode, Exception Ex, string Parameter)
         {
             this.MessageCode = MessageCode;

@@ -144,11 +144,6 @@ namespace DevExpress.Utils.Controls
     }
 }
 
-namespace DevExpress.Utils.Menu
-{
-    public enum DXMenuItemPriority { Normal }
-}
-
 namespace DevExpress.LookAndFeel
 {
     public enum LookAndFeelStyle { Flat, UltraFlat, Style3D, Office2003, WindowsXP, Skin }

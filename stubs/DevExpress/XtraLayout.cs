@@ -42,7 +42,6 @@ namespace DevExpress.XtraLayout
     public class OptionsTableLayoutItem
     {
         public int ColumnIndex { get; set; }
-        public int RowIndex { get; set; }
     }
 
     public abstract class BaseLayoutItem : System.ComponentModel.Component, System.ComponentModel.ISupportInitialize
@@ -115,7 +114,6 @@ namespace DevExpress.XtraLayout
         Label caption;
 
         public Size ControlMaxSize { get; set; }
-        public Size ControlMinSize { get; set; }
 
         public Control Control
         {

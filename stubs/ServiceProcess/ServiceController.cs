@@ -63,7 +63,7 @@ namespace System.ServiceProcess
         {
             get
             {
-                string command = Command;
+                _ = Command; // an unknown service throws, as the real one does
                 try
                 {
                     string pid = File.Exists(PidFile) ? File.ReadAllText(PidFile).Trim() : "";
