@@ -1,6 +1,7 @@
 // Stand-in for DevExpress.XtraLayout (commercial, not served): layout items show and hide their controls,
 // regular groups keep the designer's places (hidden items give their room to the ones after them, items
-// on the right or bottom edge stretch), flow groups flow their visible items in rows.
+// on the right or bottom edge stretch, captions and labels get the room their text needs in the machine's
+// font), flow groups flow their visible items in rows.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
@@ -101,6 +102,9 @@ namespace DevExpress.XtraLayout
             }
         }
 
+        /// <summary>The height that the item's texts need, padding included: more than its Size when the font is larger.</summary>
+        internal virtual int TextHeight { get { return 0; } }
+
         internal abstract void Arrange(Rectangle bounds);
         internal abstract void Hide();
 
@@ -126,14 +130,31 @@ namespace DevExpress.XtraLayout
             }
         }
 
+        bool HasCaption { get { return TextVisible && !string.IsNullOrEmpty(Text); } }
+
+        /// <summary>A caption and a label's text get the height they need in the owner's font.</summary>
+        internal override int TextHeight
+        {
+            get
+            {
+                if (control == null) return 0;
+                int text = HasCaption ? TextRenderer.MeasureText(Text, Owner.Font).Height : 0;
+                XtraEditors.LabelControl label = control as XtraEditors.LabelControl;
+                if (label != null && label.AutoSizeMode != XtraEditors.LabelAutoSizeMode.Vertical && label.Text != "")
+                    text = Math.Max(text, TextRenderer.MeasureText(label.Text, label.Font).Height);
+                return text == 0 ? 0 : text + Padding.Top + Padding.Bottom;
+            }
+        }
+
         internal override void Arrange(Rectangle bounds)
         {
             if (control == null) return;
             Rectangle inner = new Rectangle(bounds.X + Padding.Left, bounds.Y + Padding.Top, Math.Max(0, bounds.Width - Padding.Left - Padding.Right), Math.Max(0, bounds.Height - Padding.Top - Padding.Bottom));
-            if (TextVisible && !string.IsNullOrEmpty(Text))
+            if (HasCaption)
             {
                 if (caption == null) { caption = new Label { AutoSize = false, BackColor = Color.Transparent, TextAlign = ContentAlignment.MiddleLeft }; Owner.Controls.Add(caption); }
-                int w = TextSize.Width > 0 ? TextSize.Width : TextRenderer.MeasureText(Text, caption.Font).Width;
+                // The captions of a group are as wide as the widest text among them, and line up.
+                int w = ParentGroup.Items.OfType<LayoutControlItem>().Where(i => i.Shown && i.HasCaption).Max(i => Math.Max(i.TextSize.Width, TextRenderer.MeasureText(i.Text, caption.Font).Width));
                 caption.Text = Text;
                 caption.Bounds = new Rectangle(inner.X, inner.Y, w, inner.Height);
                 caption.Visible = true;
@@ -249,23 +270,26 @@ namespace DevExpress.XtraLayout
             int designWidth = Math.Max(1, Size.Width - Padding.Left - Padding.Right);
             int designHeight = Math.Max(1, Size.Height - Padding.Top - Padding.Bottom);
             if (Size.IsEmpty) { designWidth = content.Width; designHeight = content.Height; }
+            // A row whose texts need more height than the designer gave grows, and pushes the rows below it down.
+            Dictionary<int, int> growth = Items.Where(i => i.Shown).GroupBy(i => i.Location.Y + i.Size.Height).ToDictionary(r => r.Key, r => r.Max(i => Math.Max(0, i.TextHeight - i.Size.Height)));
             foreach (BaseLayoutItem item in Items)
             {
                 if (!item.Shown) { item.Hide(); continue; }
                 Rectangle design = new Rectangle(item.Location, item.Size);
+                int top = design.Y + growth.Where(r => r.Key <= design.Y).Sum(r => r.Value);
                 // Hidden items in the same row give their width to the items after them.
                 int shift = Items.Where(h => !h.Shown && !(h is EmptySpaceItem) && h.Location.X < design.X && h.Location.Y < design.Bottom && h.Location.Y + h.Size.Height > design.Y).Sum(h => h.Size.Width);
                 int left = design.X - shift;
                 int right = design.Right >= designWidth - 2 ? content.Width : design.Right - shift;
-                int bottom = design.Bottom >= designHeight - 2 ? content.Height : design.Bottom;
+                int bottom = design.Bottom >= designHeight - 2 ? content.Height : top + design.Height + growth[design.Bottom];
                 Size preferred = item.Preferred;
-                int width = right - left, height = bottom - design.Y;
+                int width = right - left, height = bottom - top;
                 if (item.SizeConstraintsType == SizeConstraintsType.Custom)
                 {
                     if (item.MaxSize.Width > 0) width = Math.Min(width, preferred.Width);
                     if (item.MaxSize.Height > 0) height = Math.Min(height, preferred.Height);
                 }
-                item.Arrange(new Rectangle(content.X + left, content.Y + design.Y, Math.Max(0, width), Math.Max(0, height)));
+                item.Arrange(new Rectangle(content.X + left, content.Y + top, Math.Max(0, width), Math.Max(0, height)));
             }
         }
     }

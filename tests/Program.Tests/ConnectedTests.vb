@@ -101,6 +101,12 @@ Public Class ConnectedTests
 
             Assert.Equal(File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "VERSION.DAT"))(0), dialog.lblVersioneProgramma.Text)
             Assert.Equal(New Date(2026, 12, 1).ToShortDateString(), dialog.lblUltimoAggiornamento.Text)
+            ' Captions and values are shown in full: each has the room its text needs in this machine's font.
+            For Each shown In {dialog.LayoutTextVersioneProgramma.Text, dialog.lblVersioneProgramma.Text, dialog.LayoutTextUltimoAggiornamento.Text, dialog.lblUltimoAggiornamento.Text}
+                Dim label = ProgramData.Find(Of Label)(dialog).Single(Function(l) l.Text = shown)
+                Dim needed = TextRenderer.MeasureText(shown, label.Font)
+                Assert.True(label.Visible AndAlso label.Width >= needed.Width AndAlso label.Height >= needed.Height, $"{shown}: {label.Size}, needs {needed}")
+            Next
         End Using
     End Sub
 
