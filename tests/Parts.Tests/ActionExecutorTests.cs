@@ -18,18 +18,33 @@ namespace BellaTroParts.Tests
         const string Software = "BELLATROTEST";
         readonly string installDir = Path.Combine(Path.GetTempPath(), "bellatro-install-" + Guid.NewGuid().ToString("N"));
         readonly ClsActionExecutor executor = new ClsActionExecutor(Software);
+        // The common data folder, what its TempFolder held and the product's key before the test, to leave them as they were.
+        readonly string dataFolder = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "BELLATRO");
+        readonly bool dataFolderExisted, productKeyExisted;
+        readonly string[] tempFiles;
 
         public ActionExecutorTests()
         {
+            dataFolderExisted = Directory.Exists(dataFolder);
+            using (RegistryKey product = Registry.LocalMachine.OpenSubKey(@"SOFTWARE\ZENBETO"))
+                productKeyExisted = product != null;
             Directory.CreateDirectory(installDir);
-            Registry.LocalMachine.CreateSubKey(@"SOFTWARE\ZENBETO\" + Software).SetValue("path", installDir);
+            using (RegistryKey key = Registry.LocalMachine.CreateSubKey(@"SOFTWARE\ZENBETO\" + Software))
+                key.SetValue("path", installDir);
             executor.SetApplicationVar();
             Directory.CreateDirectory(executor.GetTempFolder());
+            tempFiles = Directory.GetFiles(executor.GetTempFolder());
         }
 
         public void Dispose()
         {
             Directory.Delete(installDir, true);
+            Registry.LocalMachine.DeleteSubKeyTree(productKeyExisted ? @"SOFTWARE\ZENBETO\" + Software : @"SOFTWARE\ZENBETO", false);
+            if (!dataFolderExisted)
+                Directory.Delete(dataFolder, true);
+            else
+                foreach (string file in Directory.GetFiles(executor.GetTempFolder()).Except(tempFiles))
+                    File.Delete(file);
         }
 
         string PackageFile(string name, string content)

@@ -1,3 +1,4 @@
+<Collection("Machine")>
 Public Class BrowseTests
 
     Private Shared Function MenuItem(frm As FrmMain, Key As String) As ClsMenuItem

@@ -1,5 +1,6 @@
 Imports System.Xml.Linq
 
+<Collection("Machine")>
 Public Class ConnectedTests
     Implements IDisposable
 

@@ -1,5 +1,6 @@
 Imports DevExpress.XtraLayout.Utils
 
+<Collection("Machine")>
 Public Class ServiceTests
     Implements IDisposable
 

@@ -1,3 +1,4 @@
+<Collection("Machine")>
 Public Class StartTests
 
     <Fact>

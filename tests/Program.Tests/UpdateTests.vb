@@ -1,6 +1,7 @@
 Imports DevExpress.XtraLayout.Utils
 Imports BellaTroShared
 
+<Collection("Machine")>
 Public Class UpdateTests
     Implements IDisposable
 
