@@ -402,8 +402,8 @@ namespace LorveVex
             lstMessage.Clear();
             try
             {
-                var key = My.MyProject.Computer.Registry.LocalMachine.OpenSubKey(@"Software\ZENBETO\" + RegistryName,true);
-                key.SetValue("VERSION", Versione);
+                using (var key = My.MyProject.Computer.Registry.LocalMachine.OpenSubKey(@"Software\ZENBETO\" + RegistryName,true))
+                    key.SetValue("VERSION", Versione);
             }
             catch (Exception ex)
             {
@@ -457,7 +457,7 @@ namespace LorveVex
 
         public void StopService(string serviceName, int timeoutMilliseconds)
         {
-            ServiceController service = new ServiceController(serviceName);
+            using (ServiceController service = new ServiceController(serviceName))
             try
             {
                 TimeSpan timeout = TimeSpan.FromMilliseconds(timeoutMilliseconds);
@@ -472,7 +472,7 @@ namespace LorveVex
         
         public void StartService(string serviceName, int timeoutMilliseconds)
         {
-            ServiceController service = new ServiceController(serviceName);
+            using (ServiceController service = new ServiceController(serviceName))
             try
             {
                 TimeSpan timeout = TimeSpan.FromMilliseconds(timeoutMilliseconds);

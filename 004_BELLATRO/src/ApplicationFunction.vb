@@ -166,11 +166,13 @@ Public Class ApplicationFunction
         Registrykey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(key)
         If Not (Registrykey Is Nothing) Then
             strLanguage = Registrykey.GetValue("Language") & ""
+            Registrykey.Close()
         End If
         If strLanguage = "" Then
             Registrykey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(key)
             If Not (Registrykey Is Nothing) Then
                 strLanguage = Registrykey.GetValue("Language")
+                Registrykey.Close()
             End If
         End If
         key = "SOFTWARE\Wow6432Node\ZENBETO\BELLATRO2"
@@ -178,12 +180,14 @@ Public Class ApplicationFunction
             Registrykey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(key)
             If Not (Registrykey Is Nothing) Then
                 strLanguage = Registrykey.GetValue("Language") & ""
+                Registrykey.Close()
             End If
         End If
         If strLanguage = "" Then
             Registrykey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(key)
             If Not (Registrykey Is Nothing) Then
                 strLanguage = Registrykey.GetValue("Language")
+                Registrykey.Close()
             End If
         End If
 
@@ -358,9 +362,10 @@ Public Class ApplicationFunction
     Public Shared Sub ExtractZipFile(ByVal archiveFilenameIn As String, ByVal password As String, ByVal outFolder As String, ByVal Blocking As Boolean)
         Dim zf As ICSharpCode.SharpZipLib.Zip.ZipFile = Nothing
         Dim fileName As String = ""
+        Dim fs As FileStream = Nothing
 
         Try
-            Dim fs As FileStream = File.OpenRead(archiveFilenameIn)
+            fs = File.OpenRead(archiveFilenameIn)
             zf = New ICSharpCode.SharpZipLib.Zip.ZipFile(fs)
             If Not String.IsNullOrEmpty(password) Then
                 zf.Password = password
@@ -416,6 +421,8 @@ Public Class ApplicationFunction
                 zf.IsStreamOwner = True
                 ' Makes close also shut the underlying stream
                 zf.Close()
+            ElseIf fs IsNot Nothing Then
+                fs.Close()
             End If
         End Try
     End Sub
@@ -426,11 +433,11 @@ Public Class ApplicationFunction
         Dim canalname As String = System.Guid.NewGuid().ToString()
         props.Add("name", canalname)
         props.Add("portName", canalname)
-        props.Add("typeFilterLevel", "Full")
+        props.Add("typeFilterLevel", "Low")
         ' do not receive requests
         props.Add("rejectRemoteRequests", True)
-        ' authorization to Everyone (universal identifier S-1-1-0)
-        Dim x As String = New SecurityIdentifier("S-1-1-0").Translate(GetType(NTAccount)).ToString()
+        ' authorization to the user who runs the program only
+        Dim x As String = WindowsIdentity.GetCurrent().Name
         props.Add("authorizedGroup", x)
         channel = New IpcChannel(props, New BinaryClientFormatterSinkProvider(props, Nothing), New BinaryServerFormatterSinkProvider(props, Nothing))
         ' register the channel
@@ -506,6 +513,8 @@ Public Class ApplicationFunction
                 ExecutePatch(ListaVersioni(0), ResumeExecute)
                 ListaVersioni.Remove(ListaVersioni(0))
             Loop
+            ' Once every version is applied nothing is left for a resume.
+            If Not UpdateFatalError Then SerializeData(ApplicationCommonDataDir & "PendingUpdate.xml", ListaVersioni)
             UpdateFatalError = (PrecIsFatal Or UpdateFatalError)
         Catch ex As Exception
             AddLogMessage(18, GetBellaTroVersion, ex)
@@ -661,7 +670,8 @@ Public Class ApplicationFunction
                 End If
 
             Catch ex As Exception
-
+                UpdateFatalError = True
+                AddLogMessage(3, obyversion, ex)
             End Try
 
             If ListaErrori.Count <> 0 Then

@@ -381,6 +381,9 @@ Public Class ClsAppManager
                             obyerrors.Clear()
                         End If
                     End If
+                Else
+                    ' The service could not be reached: RemoteActionExecutor has logged it.
+                    Return False
                 End If
             Loop
 
@@ -396,8 +399,12 @@ Public Class ClsAppManager
 
                 If Not Executor Is Nothing Then
                     Executor.UpdateRegistryVersion(obyversion.RegistryName, obyversion.Version, obyerrors)
+                Else
+                    Return False
                 End If
             Catch ex As Exception
+                Call AddLogMessage(3, obyversion, ex)
+                Return False
             End Try
 
             If obyerrors.Count <> 0 Then
@@ -461,8 +468,9 @@ Public Class ClsAppManager
         Dim FileOut As String = ""
 
         Debug.WriteLine("ExtractZipFile" & archiveFilenameIn)
+        Dim fs As FileStream = Nothing
         Try
-            Dim fs As FileStream = File.OpenRead(archiveFilenameIn)
+            fs = File.OpenRead(archiveFilenameIn)
             zf = New ZipFile(fs)
             If (Not String.IsNullOrEmpty(password)) Then
                 zf.Password = password     ' AES encrypted entries are handled automatically
@@ -507,6 +515,8 @@ Public Class ClsAppManager
                 ' Makes close also shut the underlying stream
                 ' Ensure we release resources
                 zf.Close()
+            ElseIf fs IsNot Nothing Then
+                fs.Close()
             End If
         End Try
 
@@ -718,6 +728,8 @@ Public Class ClsAppManager
             End If
 
         Loop
+        ' What is left, nothing once every version is applied, so that a resume does not apply one again.
+        Call SerializeData(IO.Path.Combine(ApplicationInfo.ApplicationCommonDataDir, "PendingUpdate.xml"), listaVersioni)
 
     End Sub
 

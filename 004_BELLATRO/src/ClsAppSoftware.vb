@@ -114,6 +114,8 @@ Public Class ClsAppSoftware
     ''' </summary>
     Function GetVersionToUpdate() As List(Of clsVersion)
         Dim SWObject As clsSoftware = GetSoftware()
+        ' A software that the site does not list has nothing to update to.
+        If SWObject Is Nothing Then Return New List(Of clsVersion)
 
         'Prendo la versione corrente
         Dim VersioneCorrente As String = VersioneInstallata
@@ -326,12 +328,13 @@ Public Class ClsAppSoftware
         Try
             Dim MyFile As String = System.IO.Path.Combine(SoftwarePath, "VERSION.DAT")
             If File.Exists(MyFile) Then
-                Dim objReader As New System.IO.StreamReader(MyFile)
-                Do While objReader.Peek() <> -1
-                    VersionNumber = objReader.ReadLine()
-                    objReader.Close()
-                    Return VersionNumber
-                Loop
+                Using objReader As New System.IO.StreamReader(MyFile)
+                    Do While objReader.Peek() <> -1
+                        VersionNumber = objReader.ReadLine()
+                        objReader.Close()
+                        Return VersionNumber
+                    Loop
+                End Using
             End If
         Catch ex As Exception
 

@@ -138,8 +138,11 @@ Public Class ClsApplicationProcedure
 
         With DataLoader
             .OpenConnection()
-            LoadFirstData()
-            .CloseConnection()
+            Try
+                LoadFirstData()
+            Finally
+                .CloseConnection()
+            End Try
         End With
 
         If Not DeSerializeData(Path.Combine(ApplicationInfo.ApplicationCommonDataDir, "BELLATRO.XML"), BellaTroObject, False) Then
@@ -383,6 +386,7 @@ Public Class ClsApplicationProcedure
         ' Appending "" turns a missing value into "". The lookup order is user, then the 32-bit
         ' machine view, then the native machine view, then DefaultLanguage.
         If Not returnkey Is Nothing Then Language = returnkey.GetValue("Language") & ""
+        returnkey?.Close()
         If Language = "" Then Language = CStr(Registry.GetValue(String.Format("HKEY_LOCAL_MACHINE\Software\Wow6432Node\{0}\{1}", ApplicationInfo.CustomerName, ApplicationInfo.Registro_programma), "LANGUAGE", ""))
 
         'Registry Language
@@ -418,8 +422,10 @@ Public Class ClsApplicationProcedure
     ''' <summary>traduce una stringa </summary>
     Public Shared Function Traduzione(CodiceTraduzione As String) As String
         Dim result As String = ""
-        ' Requires LinguaCorrente to be set by SetLanguage. A code with no text gives "".
-        If gc_traduzioni(LinguaCorrente.Key).TryGetValue(CodiceTraduzione, result) Then
+        Dim Testi As Dictionary(Of String, String) = Nothing
+        ' Until SetLanguage has set a language the default language's texts are used. Before the
+        ' texts are loaded, or for a code with no text, gives "".
+        If gc_traduzioni.TryGetValue(GetLinguaCorrente(), Testi) AndAlso Testi.TryGetValue(CodiceTraduzione, result) Then
             Return result
         End If
         Return ""
@@ -564,11 +570,10 @@ Public Class ClsApplicationProcedure
 
     Public Shared Function GetControlText(Owner As Control, Control As Object, Text$) As String
         ' In debug mode only keys that have a translation are returned, and missing ones are
-        ' logged. Otherwise the key is always built, e.g. "FrmMain.BtnOk.Text". Debug mode
-        ' requires LinguaCorrente to be set.
+        ' logged. Otherwise the key is always built, e.g. "FrmMain.BtnOk.Text".
         If Debugmode Then
             Dim tmp$ = $"{Owner.GetType.Name}.{Control.Name}.{Text}"
-            If Not gc_traduzioni(LinguaCorrente.Key).ContainsKey(tmp) Then
+            If Not gc_traduzioni(GetLinguaCorrente()).ContainsKey(tmp) Then
                 Diagnostics.Debug.WriteLine($"Missing:{tmp}")
                 Return ""
             Else
@@ -620,10 +625,11 @@ Public Class ClsApplicationProcedure
 
         Dim svgBmp As New DevExpress.Utils.Svg.SvgBitmap(svg)
         ' Scale 1 renders at the SVG's own size. SetResolution changes only the DPI metadata, not
-        ' the pixel count.
-        Dim b As New Bitmap(svgBmp.Render(Nothing, 1))
-        b.SetResolution(16, 16)
-        Return Icon.FromHandle(b.GetHicon)
+        ' the pixel count. The icon is a copy: both bitmaps are released once it is made.
+        Using Rendered As Image = svgBmp.Render(Nothing, 1), b As New Bitmap(Rendered)
+            b.SetResolution(16, 16)
+            Return Icon.FromHandle(b.GetHicon)
+        End Using
 
     End Function
 

@@ -218,8 +218,8 @@ Public Class ClsCoreData
                         Dim l_LingueAbilitate As String = clsDataLoader.GetField(dr, "LingueAbilitate", "")
                         ' An empty LingueAbilitate enables the software for every language.
                         ' Contains is a substring test, so a key that appears anywhere in the list
-                        ' matches. LinguaCorrente must be set before this runs.
-                        If l_LingueAbilitate.Contains(LinguaCorrente.Key) = True Or String.IsNullOrEmpty(l_LingueAbilitate) = True Then
+                        ' matches. Without a language set, the default language is used.
+                        If l_LingueAbilitate.Contains(ClsApplicationProcedure.GetLinguaCorrente()) = True Or String.IsNullOrEmpty(l_LingueAbilitate) = True Then
                             Dim l_Software As New ClsAppSoftware With {
                                 .SoftwareName = clsDataLoader.GetField(dr, "SoftwareName", ""),
                                 .RegistryName = clsDataLoader.GetField(dr, "RegistryName", ""),

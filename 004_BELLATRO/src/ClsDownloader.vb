@@ -23,9 +23,10 @@ Public Class ClsDownloader
             Try
                 Dim req = MyBase.GetWebRequest(address)
                 req.Method = "HEAD"
-                Dim resp = req.GetResponse()
-                Dim ds As String = resp.Headers.Get("Content-Length")
-                Long.TryParse(ds, sz)
+                Using resp = req.GetResponse()
+                    Dim ds As String = resp.Headers.Get("Content-Length")
+                    Long.TryParse(ds, sz)
+                End Using
             Catch ex As Exception
                 ' eat exception
             End Try

@@ -43,14 +43,15 @@ Public Class FrmImpostazioni
         Dim line As String = ""
         Try
             ' Leggo il file e verifico se esiste una versione corrente
-            Dim currFile As StreamReader = New StreamReader(Path.Combine(ApplicationInfo.ApplicationDir, "VERSION.DAT"))
-            ' Only the first line is returned; a missing, empty or unreadable VERSION.DAT gives an
-            ' empty string.
-            Do While currFile.Peek <> -1
-                line = currFile.ReadLine()
-                currFile.Close()
-                Return line
-            Loop
+            Using currFile As StreamReader = New StreamReader(Path.Combine(ApplicationInfo.ApplicationDir, "VERSION.DAT"))
+                ' Only the first line is returned; a missing, empty or unreadable VERSION.DAT gives an
+                ' empty string.
+                Do While currFile.Peek <> -1
+                    line = currFile.ReadLine()
+                    currFile.Close()
+                    Return line
+                Loop
+            End Using
         Catch ex As Exception
         End Try
         Return line

@@ -82,6 +82,7 @@ Module GraphicsExtension
         graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         graphics.DrawPath(pen, path)
         graphics.SmoothingMode = sm
+        path.Dispose()
     End Sub
 
     <System.Runtime.CompilerServices.Extension>
@@ -98,6 +99,7 @@ Module GraphicsExtension
         graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         graphics.FillPath(brush, path)
         graphics.SmoothingMode = sm
+        path.Dispose()
     End Sub
 
     <System.Runtime.CompilerServices.Extension>

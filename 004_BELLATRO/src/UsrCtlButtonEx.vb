@@ -81,6 +81,7 @@ Public Class UsrCtlButtonEx
         ' been processed.
         Me.BeginInvoke(Sub()
                            MyBase.OnClick(e)
+                           RaiseEvent ButtonClick(Me, EventArgs.Empty)
                        End Sub)
 
     End Sub

@@ -49,8 +49,11 @@ Public Class UsrCtllargeButton
             Dim Fondo As Graphics
             Fondo = Graphics.FromImage(Immagine)
             ' With radius 5, any height below 10 turns the shape into a capsule.
-            Fondo.FillRoundedRectangle(New SolidBrush(LargeButtonColor.Item(ImageType)), 0, 0, Immagine.Width, Immagine.Height, 5)
+            Using Pennello As New SolidBrush(LargeButtonColor.Item(ImageType))
+                Fondo.FillRoundedRectangle(Pennello, 0, 0, Immagine.Width, Immagine.Height, 5)
+            End Using
             Fondo.Save()
+            Fondo.Dispose()
             LargeButtonImage(ImageType) = Immagine
         End If
         ' When the size equals ButtonSize, nothing is drawn, so the cache must already hold this

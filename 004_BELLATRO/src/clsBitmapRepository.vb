@@ -6,7 +6,7 @@ Public Class clsBitmapRepository(Of t, Tvalue)
     Inherits SortedList(Of t, Tvalue)
 
     Public Property MaxSize As Integer = 200
-    Private InternalList As List(Of Tvalue) = New List(Of Tvalue)
+    Private InternalList As List(Of t) = New List(Of t)
 
     Public Sub New(ByVal MaxSize As Integer)
         MyBase.New()
@@ -31,10 +31,10 @@ Public Class clsBitmapRepository(Of t, Tvalue)
             End If
         Else
             If Me.TryGetValue(key, tmp) Then
-                ' Moving the hit to the end keeps InternalList ordered from least to most recently
-                ' used.
-                InternalList.Remove(tmp)
-                InternalList.Add(tmp)
+                ' Moving the hit's key to the end keeps InternalList ordered from least to most
+                ' recently used.
+                InternalList.Remove(key)
+                InternalList.Add(key)
 
                 Return tmp
             Else
@@ -44,15 +44,14 @@ Public Class clsBitmapRepository(Of t, Tvalue)
                 If InternalList.Count > 0 And InternalList.Count > MaxSize Then
                     Dim id As Integer
 
-                    ' The oldest value is located in the sorted list by value, since InternalList
-                    ' holds no keys.
-                    id = Me.IndexOfValue(InternalList(0))
+                    ' The least recently used key goes, whatever values the entries hold.
+                    id = Me.IndexOfKey(InternalList(0))
                     Me.RemoveAt(id)
                     InternalList.RemoveAt(0)
                 End If
 
                 Me.Add(key, tmp)
-                InternalList.Add(tmp)
+                InternalList.Add(key)
                 Return tmp
             End If
         End If

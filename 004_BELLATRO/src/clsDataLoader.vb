@@ -40,7 +40,7 @@ Public Class clsDataLoader
     ''' </summary>
     Public Sub OleDbGenericDataReader(QueryName As String, ObjectCreator As Func(Of IDataReader, Object), CollectionCreator As Action(Of Object), Optional Parametri As Tuple(Of String, Object)() = Nothing, Optional RecordReadAction As Action(Of Object) = Nothing)
         Dim dataGen As IDataReader = DataGetReader(QueryName, Parametri)
-        ' A Nothing reader, for example after a failed OLE DB query, means no rows and no error.
+        ' A Nothing reader, for example after a failed OLE DB query (already reported), means no rows.
         If dataGen Is Nothing Then Exit Sub
         Do While dataGen.Read
             Try
@@ -134,6 +134,7 @@ Public Class clsDataLoader
                                            Dim dataGen As OleDbDataReader = cmd.ExecuteReader()
                                            Return dataGen
                                        Catch ex As Exception
+                                           ShowError(ex)
                                            Return Nothing
                                        End Try
                                    End Function
@@ -181,19 +182,23 @@ Public Class clsDataLoader
         Dim Files As ZipFile = Nothing
         Dim ze As ZipEntry = Nothing
         Dim fs As FileStream = System.IO.File.OpenRead(archiveFilenameIn)
-        Files = New ZipFile(fs)
-        If Not String.IsNullOrEmpty(password) Then
-            Files.Password = password
-        End If
-        ze = Files.GetEntry(table)
-        Dim s As System.IO.Stream = Files.GetInputStream(ze)
-        Dim sr As New StreamReader(s, System.Text.Encoding.Default)
+        Try
+            Files = New ZipFile(fs)
+            If Not String.IsNullOrEmpty(password) Then
+                Files.Password = password
+            End If
+            ze = Files.GetEntry(table)
+            Dim s As System.IO.Stream = Files.GetInputStream(ze)
+            Dim sr As New StreamReader(s, System.Text.Encoding.Default)
 
-        Dim List As List(Of ExpandoObject) = NetJSON.NetJSON.Deserialize(Of List(Of ExpandoObject))(sr)
-        sr.Close()
-        fs.Close()
-        Files.Close()
-        Return List
+            Dim List As List(Of ExpandoObject) = NetJSON.NetJSON.Deserialize(Of List(Of ExpandoObject))(sr)
+            sr.Close()
+            Return List
+        Finally
+            ' Released whether or not the table could be read.
+            fs.Close()
+            If Files IsNot Nothing Then Files.Close()
+        End Try
     End Function
 
     Public Shared Function GetField(dr As IDataReader, FieldName As String, Optional defaultvalue As Object = "") As Object

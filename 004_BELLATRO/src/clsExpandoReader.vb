@@ -50,6 +50,11 @@ Public Class clsExpandoReader(Of T As Class)
     ''' Determina se DataReader è chiuso oppure no.
     ''' </summary>
     Public ReadOnly Property IsClosed As Boolean Implements IDataReader.IsClosed
+        Get
+            Return _closed
+        End Get
+    End Property
+    Private _closed As Boolean
 
     ''' <summary>
     ''' Ottiene il numero di righe delle istruzioni Transact-SQL.
@@ -60,9 +65,9 @@ Public Class clsExpandoReader(Of T As Class)
     ''' Chiude DataReader dell'oggetto.
     ''' </summary>
     Public Overloads Sub Close() Implements IDataReader.Close
-        ' Disposes only the enumerator. IsClosed, Depth and RecordsAffected are never set, so they
-        ' stay False and 0.
+        ' Disposes the enumerator. Depth and RecordsAffected are never set, so they stay 0.
         _iterator.Dispose()
+        _closed = True
     End Sub
 
     ''' <summary>

@@ -90,6 +90,8 @@ Public Class clsExpandoZipConnection
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
             If disposing Then
+                ' An open archive is closed, and its file released.
+                If _State = ConnectionState.Open Then Close()
             End If
         End If
         Me.disposedValue = True

@@ -161,12 +161,13 @@ Public Class clsSoftwareData
             Dim result As String = ""
 
             Try
-                Dim Inputfile As New System.IO.StreamReader(clsSharedUtilities.FIlePath(path) & "VERSION.DAT")
-                Do While Inputfile.Peek <> -1
-                    result = Inputfile.ReadLine()
-                    Inputfile.Close()
-                    Return result
-                Loop
+                Using Inputfile As New System.IO.StreamReader(clsSharedUtilities.FIlePath(path) & "VERSION.DAT")
+                    Do While Inputfile.Peek <> -1
+                        result = Inputfile.ReadLine()
+                        Inputfile.Close()
+                        Return result
+                    Loop
+                End Using
             Catch ex As Exception
             End Try
 

@@ -48,7 +48,7 @@ Public Class usrctlDownload
 
             If ApplicationFunction.UpdateFatalError Then Exit For
 
-            strUrl = sd.Software.UrlAnalytics
+            strUrl = If(sd Is Nothing, "", sd.Software.UrlAnalytics)
             If strUrl <> "" Then
 
                 strUrl = strUrl.Replace("[usrid]", ApplicationFunction.ApplicationSetting.UsrID)
@@ -127,6 +127,7 @@ Public Class usrctlDownload
             Dim sw As Stopwatch = New Stopwatch()
             Dim speed As Double = -1
             Dim countCalculate As Integer = 0
+            Dim bytesCalculate As Long = 0
 
             Dim position As Long
             Try
@@ -137,7 +138,8 @@ Public Class usrctlDownload
                     bytesRead = resp.GetResponseStream.Read(byteBuffer, 0, 4096)
                     position += bytesRead
 
-                    Dim percent As Long = (position * 100) / fileSize
+                    ' An unknown (-1) or empty length shows no percentage.
+                    Dim percent As Long = If(fileSize > 0, (position * 100) / fileSize, 0)
                     Me.Invoke(changeTextsDelegate, New Object() {fileSize, position, percent, speed})
 
 
@@ -146,10 +148,12 @@ Public Class usrctlDownload
                     fStream.Write(byteBuffer, 0, bytesRead)
                     sw.Stop()
                     countCalculate += 1
-                    If countCalculate >= 5 Then
-                        speed = 20480 / (sw.ElapsedMilliseconds / 1000)
+                    bytesCalculate += bytesRead
+                    If countCalculate >= 5 AndAlso sw.ElapsedMilliseconds > 0 Then
+                        speed = bytesCalculate / (sw.ElapsedMilliseconds / 1000)
                         sw.Reset()
                         countCalculate = 0
+                        bytesCalculate = 0
                     End If
                 Loop
             Catch ex As Exception
@@ -164,7 +168,11 @@ Public Class usrctlDownload
                 resp.GetResponseStream.Close()
                 fStream.Close()
             Catch ex As Exception
-
+                ' A file that could not be written to the end is no download.
+                canceled = True
+                ApplicationFunction.AddLogMessage(1, CurrentVersion, ex, HttpFileName)
+            Finally
+                fStream.Dispose()
             End Try
 
 
@@ -184,14 +192,25 @@ Public Class usrctlDownload
             Dim rate As Integer = 1024 * 512
             rate = Math.Truncate(rate)
 
-            Dim FileToGet As New FileStream(HttpFileName, FileMode.Open)
-            Dim FileToSave As New FileStream(SaveFilename, FileMode.Create)
+            Dim FileToGet As FileStream = Nothing
+            Dim FileToSave As FileStream = Nothing
+            Try
+                FileToGet = New FileStream(HttpFileName, FileMode.Open)
+                FileToSave = New FileStream(SaveFilename, FileMode.Create)
+            Catch ex As Exception
+                If FileToGet IsNot Nothing Then FileToGet.Close()
+                ApplicationFunction.AddLogMessage(1, CurrentVersion, ex, HttpFileName)
+                ApplicationFunction.UpdateFatalError = True
+                Me.Invoke(New DownloadCompleteSafe(AddressOf DownloadComplete), New Object() {True})
+                Exit Sub
+            End Try
             Dim fFile As Stopwatch = New Stopwatch()
             Dim speed As Double = -1
             Dim strCount As Byte() = New Byte((rate) - 1) {}
             Dim downloadposizione As Long
 
             Dim countCalculate As Integer = 0
+            Dim bytesCalculate As Long = 0
             Dim changeTextsSafe0 As New ChangeTextsSafe(AddressOf ChangeTexts)
             Me.Invoke(changeTextsSafe0, New Object() {0, 0, 0, 0})
             Try
@@ -212,10 +231,12 @@ Public Class usrctlDownload
 
                     fFile.Stop()
                     countCalculate += 1
-                    If countCalculate >= 5 Then
-                        speed = 20480 / (fFile.ElapsedMilliseconds / 1000)
+                    bytesCalculate += iBytesRead
+                    If countCalculate >= 5 AndAlso fFile.ElapsedMilliseconds > 0 Then
+                        speed = bytesCalculate / (fFile.ElapsedMilliseconds / 1000)
                         fFile.Reset()
                         countCalculate = 0
+                        bytesCalculate = 0
                     End If
 
                 Loop
@@ -231,6 +252,15 @@ Public Class usrctlDownload
 
             End Try
 
+            ' As for a download: a cancelled or failed copy leaves no file and stops the update.
+            If BackgroundWorker1.CancellationPending Or canceled = True Then
+                File.Delete(SaveFilename)
+                If canceled = False Then ApplicationFunction.AddLogMessage(17, CurrentVersion, Nothing, "")
+                Me.Invoke(New DownloadCompleteSafe(AddressOf DownloadComplete), New Object() {True})
+                ApplicationFunction.UpdateFatalError = True
+            Else
+                Me.Invoke(New DownloadCompleteSafe(AddressOf DownloadComplete), New Object() {False})
+            End If
 
         End If
 
@@ -246,7 +276,7 @@ Public Class usrctlDownload
     Public Sub ChangeTexts(ByVal length As Long, ByVal position As Long, ByVal percent As Long, ByVal speed As Double)
         lblFileSize.Text = ApplicationFunction.GetText("DimensioneFile") & " " & Math.Round(length / 1024, 2) & " " & ApplicationFunction.GetText("KB")
         LblDownloadingFile.Text = ApplicationFunction.GetText("Downloading") & CurrentVersion.GetZipFIleName
-        lblDownloadedSize.Text = ApplicationFunction.GetText("Downloaded") & " " & Math.Round(position / 1024, 2) & " " & ApplicationFunction.GetText("KBdi") & Math.Round(length / 1024, 2) & ApplicationFunction.GetText("KB") & "(" & ProgressBar1.Value & "%)"
+        lblDownloadedSize.Text = ApplicationFunction.GetText("Downloaded") & " " & Math.Round(position / 1024, 2) & " " & ApplicationFunction.GetText("KBdi") & Math.Round(length / 1024, 2) & ApplicationFunction.GetText("KB") & "(" & percent & "%)"
         If speed = -1 Then
             LblSpeedValue.Text = ""
         Else
@@ -284,7 +314,8 @@ Public Class usrctlDownload
 
 
         btnCancel.Enabled = False
-        RaiseEvent ctrlClosed(True)
+        ' A cancelled or failed download is not completed.
+        RaiseEvent ctrlClosed(Not (ApplicationFunction.UpdateFatalError Or BackgroundWorker1.CancellationPending))
 
     End Sub
 End Class

@@ -124,6 +124,34 @@ Public Class ConnectedTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ASecondLaunchBringsTheRunningWindowBack()
+        ProgramData.Start()
+        Dim app = CType(GetType(FrmMain).Assembly.GetType("BELLATRO.My.MyProject").GetProperty("Application", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing), ApplicationServices.WindowsFormsApplicationBase)
+        ' A desktop's window manager, which gives the focus to the window that asks for it.
+        Dim windowManager = Process.Start("openbox")
+        Try
+            Threading.Thread.Sleep(1000)
+            Using frm = ProgramData.ShowMain(), other As New Form
+                ' Another window in front of the program's.
+                other.Show()
+                Assert.True(ProgramData.WaitFor(Function() Focused(other)))
+
+                ' What the running program is told when the user starts it again.
+                GetType(ApplicationServices.WindowsFormsApplicationBase).GetMethod("OnStartupNextInstance", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(app, {New ApplicationServices.StartupNextInstanceEventArgs(New ObjectModel.ReadOnlyCollection(Of String)({}), True)})
+
+                Assert.True(ProgramData.WaitFor(Function() Focused(frm)))
+            End Using
+        Finally
+            windowManager.Kill()
+        End Try
+    End Sub
+
+    Private Shared Function Focused(frm As Form) As Boolean
+        ProgramData.Pump()
+        Return Form.ActiveForm Is frm
+    End Function
+
     Private Class CommandRecorder
         Implements IObserver
         Private ReadOnly Commands As List(Of clsCommandMsg.EnumCommandMsg)

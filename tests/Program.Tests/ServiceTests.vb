@@ -65,6 +65,19 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub WithTheServiceUnreachableAnActionThatIsNotLocalIsNotApplied()
+        ProgramData.StopService()
+        ProgramData.Start()
+
+        Dim applied = ClsAppManager.ExecutePatch(Package("1.1.0", ProgramData.Action(BellaTroShared.EnumSincAction.ExecuteRegistry, "settings.reg")), False)
+
+        Assert.False(CBool(applied))
+        Assert.Equal(BellaTroShared.EnumLogMessage.CreatingRemote, CType(gc_software("EDITORPRO").ErrorList(0).MessageCode, BellaTroShared.EnumLogMessage))
+        Assert.Equal("1.0.0", File.ReadAllText(Path.Combine(InstallDir, "VERSION.DAT")))
+        Assert.True(File.Exists(Path.Combine(ApplicationInfo.ApplicationDownloadDir, "EDITORPRO_1.1.0.zip")))
+    End Sub
+
+    <Fact>
     Public Sub WithForceAsUserTheActionRunsInTheProgram()
         ProgramData.Start()
         ApplicationSetting.ForceAsUser = True

@@ -24,6 +24,23 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AnUnknownStoredLanguageStartsInTheDefaultLanguage()
+        ProgramData.Prepare()
+        Microsoft.Win32.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\ZENBETO\BELLATRO2", "LANGUAGE", "XX")
+        Try
+            ProgramData.Start()
+        Finally
+            Using key = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\ZENBETO\BELLATRO2", True)
+                key.DeleteValue("LANGUAGE")
+            End Using
+        End Try
+
+        Assert.Equal("Aggiorna", ClsApplicationProcedure.Traduzione("AGGIORNA"))
+        Assert.Contains("CALCOLO", gc_software.Keys)
+        Assert.Empty(ProgramData.Errors)
+    End Sub
+
+    <Fact>
     Public Sub AMissingDataZipEndsInTheProgramsFileNotFoundMessage()
         ProgramData.Prepare(WithData:=False)
 

@@ -16,7 +16,7 @@ Public Class UpdateTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ProgramData.Uninstall("EDITORPRO", "BELLATRO")
+        ProgramData.Uninstall("EDITORPRO", "BELLATRO", "CALCOLO")
         Site.Dispose()
     End Sub
 
@@ -45,6 +45,19 @@ Public Class UpdateTests
         Assert.False(File.Exists(Path.Combine(ApplicationInfo.ApplicationDownloadDir, "EDITORPRO_1.1.0.zip")))
         Assert.Equal(ClsCoreData.EnumStatus.ConnessoEAggiornato, Status)
         Assert.True(ProgramData.WaitFor(Function() Site.Requests.Contains("GET /analytics?download=EDITORPRO&version=1.1.0")), Site.Requests)
+    End Sub
+
+    <Fact>
+    Public Sub AnInstalledSoftwareThatTheSiteDoesNotListHasNothingToDownload()
+        ProgramData.Install("CALCOLO", "2.0.0")
+        Site.ChangeDescriptor(Sub(d) d.Root.Descendants("clsSoftware").Single(Function(s) s.Element("RegistryName").Value = "CALCOLO").Remove())
+        ProgramData.Start()
+        Using frm = ProgramData.ShowMain()
+
+            ProgramData.Click(frm.UsrCtrlTopBar1.BtnAvviaAggiornamenti)
+        End Using
+
+        Assert.Equal("1.1.0", Installed())
     End Sub
 
     <Fact>
@@ -198,5 +211,9 @@ Public Class UpdateTests
 
         Assert.Contains("editorpro.reg", ProgramData.RegeditLog.Substring(before.Length))
         Assert.Equal("1.1.0", Installed())
+        ' Nothing is left for a later resume.
+        Dim left As New List(Of clsVersion)
+        ClsApplicationProcedure.DeSerializeData(Path.Combine(ProgramData.DataDir, ClsCoreData.PendingUpdateFile), left)
+        Assert.Empty(left)
     End Sub
 End Class

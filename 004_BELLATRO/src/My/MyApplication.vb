@@ -60,7 +60,8 @@ Namespace My
             props.Add("typeFilterLevel", "Low")
             props.Add("rejectRemoteRequests", True)
 
-            Dim l As String = New SecurityIdentifier("S-1-1-0").Translate(GetType(NTAccount)).ToString()
+            ' Only the user who runs the program may use the channel.
+            Dim l As String = WindowsIdentity.GetCurrent().Name
 
             props.Add("authorizedGroup", l)
 
@@ -99,9 +100,11 @@ Namespace My
                     Dim FrmMain As FrmMain = myform
                     If myform.WindowState = FormWindowState.Minimized Then
                         FrmMain.m_windowState.LoadData()
+                        myform.WindowState = FormWindowState.Normal
                         myform.BringToFront()
                         myform.Show()
                     End If
+                    myform.Activate()
                 End If
             Next
         End Sub
