@@ -607,12 +607,6 @@ Public Class ClsAppManager
         Catch ex As Exception
             Call ShowError(ex)
         End Try
-        Try
-            My.Computer.FileSystem.WriteAllText(IO.Path.Combine(ApplicationInfo.TempPath, "BELLATRO_ERROR.TXT"), strError.ToString, False)
-            Process.Start(IO.Path.Combine(ApplicationInfo.TempPath, "BELLATRO_ERROR.TXT"))
-        Catch ex As Exception
-            Call ShowError(ex)
-        End Try
 
     End Sub
 

@@ -58,14 +58,14 @@ Public Class usrctlDownload
                     Dim myWebRequest As System.Net.WebRequest = System.Net.WebRequest.Create(strUrl)
                     If TypeOf myWebRequest Is System.Net.HttpWebRequest Then
                         myWebRequest.Timeout = 5000
-                        Dim myHttpWebResponse As System.Net.HttpWebResponse = myWebRequest.GetResponse
-                        Dim sr As New System.IO.StreamReader(myHttpWebResponse.GetResponseStream)
+                        Using myHttpWebResponse As System.Net.HttpWebResponse = myWebRequest.GetResponse
+                            Using sr As New System.IO.StreamReader(myHttpWebResponse.GetResponseStream)
 
-                        Dim strContent As String = sr.ReadToEnd()
+                                Dim strContent As String = sr.ReadToEnd()
 
 
-                        myHttpWebResponse.Close()
-                        sr.Close()
+                            End Using
+                        End Using
 
                     Else
                         ' Types other than Http and File (i.e. Ftp) come here.
