@@ -404,14 +404,14 @@ Public Class ApplicationFunction
                         ICSharpCode.SharpZipLib.Core.StreamUtils.Copy(zipStream, streamWriter, buffer)
                     End Using
                 Catch ex As Exception
-                    AddLogMessage(6, CurrentVersion, ex, fileName)
+                    AddLogMessage(BellaTroShared.EnumLogMessage.UnzippingFile, CurrentVersion, ex, fileName)
                     If Blocking Then
                         UpdateFatalError = True
                     End If
                 End Try
             Next
         Catch ex As Exception
-            AddLogMessage(7, CurrentVersion, ex, archiveFilenameIn)
+            AddLogMessage(BellaTroShared.EnumLogMessage.OpeningArchive, CurrentVersion, ex, archiveFilenameIn)
             If Blocking Then
                 UpdateFatalError = True
             End If
@@ -517,7 +517,7 @@ Public Class ApplicationFunction
             If Not UpdateFatalError Then SerializeData(ApplicationCommonDataDir & "PendingUpdate.xml", ListaVersioni)
             UpdateFatalError = (PrecIsFatal Or UpdateFatalError)
         Catch ex As Exception
-            AddLogMessage(18, GetBellaTroVersion, ex)
+            AddLogMessage(BellaTroShared.EnumLogMessage.OpenCloseChannel, GetBellaTroVersion, ex)
         Finally
         End Try
     End Sub
@@ -549,7 +549,7 @@ Public Class ApplicationFunction
         Try
             System.IO.Directory.CreateDirectory(ApplicationTempDir)
         Catch ex As Exception
-            AddLogMessage(4, obyversion, ex)
+            AddLogMessage(BellaTroShared.EnumLogMessage.CreatingDirectory, obyversion, ex)
             UpdateFatalError = True
         End Try
 
@@ -566,7 +566,7 @@ Public Class ApplicationFunction
                 Try
                     System.IO.File.Delete(line)
                 Catch ex As Exception
-                    AddLogMessage(5, obyversion, ex)
+                    AddLogMessage(BellaTroShared.EnumLogMessage.DeletingFile, obyversion, ex)
                 End Try
             Next
 
@@ -577,7 +577,7 @@ Public Class ApplicationFunction
 
         If Not System.IO.File.Exists(ApplicationTempDir & obyversion.GetXmlFIleName) Then
             UpdateFatalError = True
-            AddLogMessage(8, obyversion, Nothing)
+            AddLogMessage(BellaTroShared.EnumLogMessage.VersionMissing, obyversion, Nothing)
 
             Exit Sub
         End If
@@ -585,7 +585,7 @@ Public Class ApplicationFunction
 
         If Not DeSerializeData(ApplicationTempDir & obyversion.GetXmlFIleName, obyversionExecute) Then
             UpdateFatalError = True
-            AddLogMessage(9, obyversion, Nothing)
+            AddLogMessage(BellaTroShared.EnumLogMessage.DeserializeVersionError, obyversion, Nothing)
             Exit Sub
         End If
         obyversionExecute.ActionList.Sort(obyActionComparer)
@@ -600,20 +600,20 @@ Public Class ApplicationFunction
             'Quindi l'esecuzione successiva non è relativa al processo che ha
             'causato lo shutdown ma al processo principale: Poco utile.
             SerializeData(ApplicationTempDir & obyversionExecute.GetXmlFIleName, obyversionExecute)
-            If ActionToExecute.IdAction = 4 Then
+            If ActionToExecute.IdAction = BellaTroShared.EnumSincAction.UpdateSinc Then
                 If System.IO.File.Exists(ApplicationCommonDataDir + "STARTSINC.TXT") Then
                     Try
                         System.IO.File.Delete(ApplicationCommonDataDir + "STARTSINC.TXT")
                     Catch ex As Exception
                         UpdateFatalError = True
-                        AddLogMessage(5, obyversion, ex, ApplicationCommonDataDir + "STARTSINC.TXT")
+                        AddLogMessage(BellaTroShared.EnumLogMessage.DeletingFile, obyversion, ex, ApplicationCommonDataDir + "STARTSINC.TXT")
                     End Try
 
                 End If
                 Try
                     Shell(ApplicationDataDir + "sincrestart.exe", AppWinStyle.MaximizedFocus, False)
                 Catch ex As Exception
-                    AddLogMessage(14, obyversion, ex, "sincrestart.exe")
+                    AddLogMessage(BellaTroShared.EnumLogMessage.ShellStart, obyversion, ex, "sincrestart.exe")
                 End Try
 
             End If
@@ -632,7 +632,7 @@ Public Class ApplicationFunction
                     ListaErrori = obyActionExecutor.ExecuteAction(ActionToExecute)
                 Catch ex As Exception
                     'qui cade la connessione con lo shell!
-                    AddLogMessage(3, obyversion, ex)
+                    AddLogMessage(BellaTroShared.EnumLogMessage.ExecutingRemote, obyversion, ex)
                     UpdateFatalError = True
                 End Try
                 If ListaErrori.Count > 0 Then
@@ -671,7 +671,7 @@ Public Class ApplicationFunction
 
             Catch ex As Exception
                 UpdateFatalError = True
-                AddLogMessage(3, obyversion, ex)
+                AddLogMessage(BellaTroShared.EnumLogMessage.ExecutingRemote, obyversion, ex)
             End Try
 
             If ListaErrori.Count <> 0 Then
@@ -689,7 +689,7 @@ Public Class ApplicationFunction
         Try
             System.IO.File.Delete(ApplicationDownloadDir & obyversion.GetZipFIleName)
         Catch ex As Exception
-            AddLogMessage(5, obyversion, ex)
+            AddLogMessage(BellaTroShared.EnumLogMessage.DeletingFile, obyversion, ex)
         End Try
 
     End Sub
@@ -707,7 +707,7 @@ Public Class ApplicationFunction
 
             Catch ex As Exception
                 UpdateFatalError = True
-                AddLogMessage(10, obyversion, ex)
+                AddLogMessage(BellaTroShared.EnumLogMessage.CreatingRemote, obyversion, ex)
 
             End Try
         End If

@@ -269,7 +269,7 @@ Public Class ClsAppManager
         Try
             IO.Directory.CreateDirectory(TempDir)
         Catch ex As Exception
-            Call AddLogMessage(4, obyversion, ex, "")
+            Call AddLogMessage(EnumLogMessage.CreatingDirectory, obyversion, ex, "")
             Return False
         End Try
         UnZip_Required = True
@@ -294,7 +294,7 @@ Public Class ClsAppManager
                     IO.File.Delete(File)
 
                 Catch ex As Exception
-                    Call AddLogMessage(5, obyversion, ex, "")
+                    Call AddLogMessage(EnumLogMessage.DeletingFile, obyversion, ex, "")
 
                 End Try
             Next
@@ -304,7 +304,7 @@ Public Class ClsAppManager
         End If
         'leggo il file Xmlversione
         If Not IO.File.Exists(IO.Path.Combine(TempDir, obyversion.GetXmlFIleName)) Then
-            Call AddLogMessage(8, obyversion, Nothing)
+            Call AddLogMessage(EnumLogMessage.VersionMissing, obyversion, Nothing)
             Return False
         End If
 
@@ -312,7 +312,7 @@ Public Class ClsAppManager
 
         If Not DeSerializeData(Path.Combine(TempDir, obyversion.GetXmlFIleName), obyVersionArrived, True) Then
             'Error reading file
-            Call AddLogMessage(9, obyversion, Nothing)
+            Call AddLogMessage(EnumLogMessage.DeserializeVersionError, obyversion, Nothing)
             Return False
         Else
             obyVersionArrived.ActionList.Sort(oActioncomparer)
@@ -321,12 +321,12 @@ Public Class ClsAppManager
                 obyVersionArrived.ActionList.RemoveAt(0)
                 SerializeData(TempDir & obyVersionArrived.GetXmlFIleName, obyVersionArrived)
                 'Upgrade application engine
-                If obyAction.IdAction = 4 Then
+                If obyAction.IdAction = EnumSincAction.UpdateSinc Then
                     If IO.File.Exists(IO.Path.Combine(CommonDataDir, "STARTSINC.TXT")) Then
                         Try
                             IO.File.Delete(IO.Path.Combine(CommonDataDir, "STARTSINC.TXT"))
                         Catch ex As Exception
-                            Call AddLogMessage(5, obyversion, ex, IO.Path.Combine(CommonDataDir, "STARTSINC.TXT"))
+                            Call AddLogMessage(EnumLogMessage.DeletingFile, obyversion, ex, IO.Path.Combine(CommonDataDir, "STARTSINC.TXT"))
                             Return False
                         End Try
 
@@ -334,7 +334,7 @@ Public Class ClsAppManager
                     Try
                         Call Shell(IO.Path.Combine(ApplicationDir, "sincrestart.exe"), AppWinStyle.MaximizedFocus)
                     Catch ex As Exception
-                        Call AddLogMessage(14, obyversion, ex, "sincrestart.exe")
+                        Call AddLogMessage(EnumLogMessage.ShellStart, obyversion, ex, "sincrestart.exe")
                     End Try
 
                 End If
@@ -355,7 +355,7 @@ Public Class ClsAppManager
                                                              Try
                                                                  obyerrors = Executor.ExecuteAction(obyAction)
                                                              Catch ex As Exception
-                                                                 Call AddLogMessage(3, obyversion, ex)
+                                                                 Call AddLogMessage(EnumLogMessage.ExecutingRemote, obyversion, ex)
                                                                  Executor = Nothing
                                                                  Completed = True
                                                              End Try
@@ -403,7 +403,7 @@ Public Class ClsAppManager
                     Return False
                 End If
             Catch ex As Exception
-                Call AddLogMessage(3, obyversion, ex)
+                Call AddLogMessage(EnumLogMessage.ExecutingRemote, obyversion, ex)
                 Return False
             End Try
 
@@ -422,7 +422,7 @@ Public Class ClsAppManager
             Try
                 IO.File.Delete(IO.Path.Combine(DownloadDir, obyversion.GetZipFIleName))
             Catch ex As Exception
-                Call AddLogMessage(5, obyversion, ex)
+                Call AddLogMessage(EnumLogMessage.DeletingFile, obyversion, ex)
             End Try
         End If
         Return True
@@ -441,7 +441,7 @@ Public Class ClsAppManager
                 'Imposto nel gestore IPC le  variabili passatemi 
                 obyRemoteExecutor.SetApplicationVar()
             Catch ex As Exception
-                Call AddLogMessage(10, obyversion, ex)
+                Call AddLogMessage(EnumLogMessage.CreatingRemote, obyversion, ex)
             End Try
 
         End If
@@ -485,7 +485,7 @@ Public Class ClsAppManager
                     Dim buffer As Byte() = New Byte(4096 - 1) {}     ' 4K is optimum
                     FileOut = Path.Combine(outFolder, entryFileName)
                     If Not IsInsideFolder(outFolder, FileOut) Then
-                        Call AddLogMessage(6, Versione, Nothing, FileOut)
+                        Call AddLogMessage(EnumLogMessage.UnzippingFile, Versione, Nothing, FileOut)
                         If Blocking Then Return False
                         Continue For
                     End If
@@ -501,13 +501,13 @@ Public Class ClsAppManager
                         StreamUtils.Copy(zipStream, streamWriter, buffer)
                     End Using
                 Catch ex As Exception
-                    Call AddLogMessage(6, Versione, ex, FileOut)
+                    Call AddLogMessage(EnumLogMessage.UnzippingFile, Versione, ex, FileOut)
                     If Blocking Then Return False
 
                 End Try
             Next
         Catch ex As Exception
-            Call AddLogMessage(7, Versione, ex, archiveFilenameIn)
+            Call AddLogMessage(EnumLogMessage.OpeningArchive, Versione, ex, archiveFilenameIn)
             If Blocking Then Return False
         Finally
             If zf IsNot Nothing Then

@@ -99,7 +99,7 @@ Public Class usrctlDownload
             End If
             If Not System.IO.Directory.Exists(Path.GetDirectoryName(SaveFilename)) Then System.IO.Directory.CreateDirectory(Path.GetDirectoryName(SaveFilename))
         Catch ex As Exception
-            ApplicationFunction.AddLogMessage(1, CurrentVersion, ex, HttpFileName)
+            ApplicationFunction.AddLogMessage(BellaTroShared.EnumLogMessage.DownloadError, CurrentVersion, ex, HttpFileName)
             ApplicationFunction.UpdateFatalError = True
             Dim completeSafe As New DownloadCompleteSafe(AddressOf DownloadComplete)
             Me.Invoke(completeSafe, New Object() {True})
@@ -158,7 +158,7 @@ Public Class usrctlDownload
                 Loop
             Catch ex As Exception
                 canceled = True
-                ApplicationFunction.AddLogMessage(1, CurrentVersion, ex, HttpFileName)
+                ApplicationFunction.AddLogMessage(BellaTroShared.EnumLogMessage.DownloadError, CurrentVersion, ex, HttpFileName)
             Finally
 
             End Try
@@ -170,7 +170,7 @@ Public Class usrctlDownload
             Catch ex As Exception
                 ' A file that could not be written to the end is no download.
                 canceled = True
-                ApplicationFunction.AddLogMessage(1, CurrentVersion, ex, HttpFileName)
+                ApplicationFunction.AddLogMessage(BellaTroShared.EnumLogMessage.DownloadError, CurrentVersion, ex, HttpFileName)
             Finally
                 fStream.Dispose()
             End Try
@@ -180,7 +180,7 @@ Public Class usrctlDownload
                 File.Delete(SaveFilename)
 
                 Dim completeSafe As New DownloadCompleteSafe(AddressOf DownloadComplete)
-                If canceled = False Then ApplicationFunction.AddLogMessage(17, CurrentVersion, Nothing, "")
+                If canceled = False Then ApplicationFunction.AddLogMessage(BellaTroShared.EnumLogMessage.StoppedDownload, CurrentVersion, Nothing, "")
                 Me.Invoke(completeSafe, New Object() {True})
                 ApplicationFunction.UpdateFatalError = True
             Else
@@ -199,7 +199,7 @@ Public Class usrctlDownload
                 FileToSave = New FileStream(SaveFilename, FileMode.Create)
             Catch ex As Exception
                 If FileToGet IsNot Nothing Then FileToGet.Close()
-                ApplicationFunction.AddLogMessage(1, CurrentVersion, ex, HttpFileName)
+                ApplicationFunction.AddLogMessage(BellaTroShared.EnumLogMessage.DownloadError, CurrentVersion, ex, HttpFileName)
                 ApplicationFunction.UpdateFatalError = True
                 Me.Invoke(New DownloadCompleteSafe(AddressOf DownloadComplete), New Object() {True})
                 Exit Sub
@@ -243,7 +243,7 @@ Public Class usrctlDownload
 
             Catch ex As Exception
                 canceled = True
-                ApplicationFunction.AddLogMessage(1, CurrentVersion, ex, HttpFileName)
+                ApplicationFunction.AddLogMessage(BellaTroShared.EnumLogMessage.DownloadError, CurrentVersion, ex, HttpFileName)
             Finally
 
                 FileToGet.Close()
@@ -255,7 +255,7 @@ Public Class usrctlDownload
             ' As for a download: a cancelled or failed copy leaves no file and stops the update.
             If BackgroundWorker1.CancellationPending Or canceled = True Then
                 File.Delete(SaveFilename)
-                If canceled = False Then ApplicationFunction.AddLogMessage(17, CurrentVersion, Nothing, "")
+                If canceled = False Then ApplicationFunction.AddLogMessage(BellaTroShared.EnumLogMessage.StoppedDownload, CurrentVersion, Nothing, "")
                 Me.Invoke(New DownloadCompleteSafe(AddressOf DownloadComplete), New Object() {True})
                 ApplicationFunction.UpdateFatalError = True
             Else
