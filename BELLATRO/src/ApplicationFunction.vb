@@ -382,7 +382,7 @@ Public Class ApplicationFunction
                 End If
                 Try
                     'can happen if the file name contains undesired character
-                    Dim entryFileName As [String] = zipEntry.Name
+                    Dim entryFileName As String = zipEntry.Name
 
                     Dim buffer As Byte() = New Byte(4095) {}
                     fileName = Path.Combine(outFolder, entryFileName)
@@ -437,8 +437,7 @@ Public Class ApplicationFunction
         ' do not receive requests
         props.Add("rejectRemoteRequests", True)
         ' authorization to the user who runs the program only
-        Dim x As String = WindowsIdentity.GetCurrent().Name
-        props.Add("authorizedGroup", x)
+        props.Add("authorizedGroup", WindowsIdentity.GetCurrent().Name)
         channel = New IpcChannel(props, New BinaryClientFormatterSinkProvider(props, Nothing), New BinaryServerFormatterSinkProvider(props, Nothing))
         ' register the channel
         ChannelServices.RegisterChannel(channel, False)

@@ -481,7 +481,7 @@ Public Class ClsAppManager
                 End If
 
                 Try
-                    Dim entryFileName As [String] = zipEntry.Name
+                    Dim entryFileName As String = zipEntry.Name
                     Dim buffer As Byte() = New Byte(4096 - 1) {}     ' 4K is optimum
                     FileOut = Path.Combine(outFolder, entryFileName)
                     If Not IsInsideFolder(outFolder, FileOut) Then

@@ -198,7 +198,6 @@ Public Class ClsAppSoftware
                             If File.Exists(MyFolder) Then Return True
                         End If
                         If Not String.IsNullOrEmpty(RegistryKeyName) And Not String.IsNullOrEmpty(RegistryValueName) Then
-                            Dim MachineName As String = ""
                             Dim DefaultValue As String = ""
                             ' GetValue returns Nothing only when the key is missing. A missing
                             ' value under an existing key returns the empty default, which still
@@ -284,8 +283,7 @@ Public Class ClsAppSoftware
     ''' </summary>
     ReadOnly Property ImagePicture As Image
         Get
-            Dim Id = IdImmagine
-            Return ClsApplicationProcedure.GetImageById(Id, ClsApplicationProcedure.GetLinguaCorrente(), ClsCoreData.Repository_Immagini)
+            Return ClsApplicationProcedure.GetImageById(IdImmagine, ClsApplicationProcedure.GetLinguaCorrente(), ClsCoreData.Repository_Immagini)
         End Get
     End Property
     ReadOnly Property Descrizione

@@ -4,7 +4,7 @@ Public Class ClsApplicationInfo
     Public Property Registro_programma As String
     Public Property Registro_utente As String
     Public Property Registro_Common As String
-    Public Property Version As [Decimal]
+    Public Property Version As Decimal
     Public Property DatabaseName As Object
     Public Property DatabasePassword As Object
     Public Property ApplicationTitleTraductionId As String

@@ -33,9 +33,6 @@ Public Class ClsApplicationProcedure
 
     Friend Shared Sub ApplicationStartup()
 
-        ' ContinueReading is not read again in this method.
-        Dim ContinueReading As Boolean = True
-
         ' The steps below depend on their order. SetDebugMode fixes the common data and download
         ' folders that the folder creation, ContentHome and LoadUserSetting use.
         ' FillFirstApplicationData fills the language list that SetLanguage searches.
@@ -82,7 +79,6 @@ Public Class ClsApplicationProcedure
         For Each SpecialDir As String In enumNames
 
             Dim f As FieldInfo = fields.GetField(SpecialDir)
-            Dim descArray() As Object = f.GetCustomAttributes(GetType(DescriptionAttribute), False)
 
             ' The key is the enum name, so names that share a value are each added once and Add
             ' never meets a duplicate. For a static enum field, the argument to GetValue is

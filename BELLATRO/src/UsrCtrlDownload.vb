@@ -287,13 +287,12 @@ Public Class UsrCtrlDownload
         ' A size of 0 gives an empty string. The thresholds are strict, so exactly 1024 shows as
         ' "1,024.00 b" and 1536 shows as "1.50 Kb".
         If Bytes <> 0 Then
-            Dim NumBytes As Long = Bytes
             Dim SZ As EnumSize = Size
             If Size = EnumSize.Automatic Then
-                If NumBytes > 1024 * 1024 Then
+                If Bytes > 1024 * 1024 Then
                     SZ = EnumSize.Mb
                 Else
-                    If NumBytes > 1024 Then
+                    If Bytes > 1024 Then
                         SZ = EnumSize.Kbs
                     Else
                         SZ = EnumSize.Bytes
@@ -313,7 +312,7 @@ Public Class UsrCtrlDownload
                     Suff = "Mb"
             End Select
 
-            Return String.Format("{0:#,0.00} {1}", NumBytes / Divisore, Suff)
+            Return String.Format("{0:#,0.00} {1}", Bytes / Divisore, Suff)
         Else
             Return ""
         End If

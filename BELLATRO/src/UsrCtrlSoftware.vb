@@ -47,7 +47,6 @@ Public Class UsrCtrlSoftware
 
         End If
 
-        Dim srcImgSize32 As New System.Drawing.Size(32, 32)
         Dim srcImgSize20 As New System.Drawing.Size(20, 20)
 
         BtnSoftwareDettagli.SetControl(ClsApplicationProcedure.GetSvgImage("SOFTWARE_DETTAGLI"), ClsApplicationProcedure.GetSvgImage("SOFTWARE_DETTAGLI_S"), ClsApplicationProcedure.Traduzione(ClsApplicationProcedure.GetControlText(Me, BtnSoftwareDettagli, "Caption")), Color.LightGray)

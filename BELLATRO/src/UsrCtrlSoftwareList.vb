@@ -41,7 +41,6 @@ Public Class UsrCtrlSoftwareList
 
     Public Sub CreateSoftwareControl()
         LayoutControl1.SuspendLayout()
-        Dim Ll_Count As Integer = GruppoSoftware.Items.OfType(Of DevExpress.XtraLayout.LayoutControlItem).ToList.Count
         GruppoSoftware.Visibility = DevExpress.XtraLayout.Utils.LayoutVisibility.Never
         DeleteExistingControl()
 

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.ComponentModel;
 using System.IO;
 using System.Reflection;
 using System.ServiceProcess;
@@ -374,7 +373,6 @@ namespace LorveVex
             foreach (string _s in Enum.GetNames(EnumType))
             {
                 fi = EnumType.GetField(_s);
-                object[] attributes = fi.GetCustomAttributes(typeof(DescriptionAttribute), false);
                 clsEnumComboItem obyItem = new clsEnumComboItem(_s, Microsoft.VisualBasic.CompilerServices.Conversions.ToString(fi.GetValue(fi)));
                 lst.Add(obyItem);
             }

@@ -1,7 +1,6 @@
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 using System;
-using System.Diagnostics;
 using System.IO;
 using System.Threading;
 
@@ -20,11 +19,8 @@ namespace SINCRESTART
             {
                 File.Delete(ApplicationCommonDataDir + "STARTSINC.TXT");
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(ex);
-                Exception ex2 = ex;
-                ProjectData.ClearProjectError();
             }
             while (!File.Exists(ApplicationCommonDataDir + "STARTSINC.TXT"))
                 Thread.Sleep(1000);
@@ -33,21 +29,15 @@ namespace SINCRESTART
                 Console.Write(Path.Combine(GetConsolePath(), "BELLATRO.EXE") + " -resume");
                 Interaction.Shell(Path.Combine(GetConsolePath(), "BELLATRO.EXE") + " -resume", AppWinStyle.MaximizedFocus, false, -1);
             }
-            catch (Exception ex3)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(ex3);
-                Exception ex4 = ex3;
-                ProjectData.ClearProjectError();
             }
             try
             {
                 File.Delete(ApplicationCommonDataDir + "STARTSINC.TXT");
             }
-            catch (Exception ex5)
+            catch (Exception)
             {
-                ProjectData.SetProjectError(ex5);
-                Exception ex6 = ex5;
-                ProjectData.ClearProjectError();
             }
         }
 

@@ -61,9 +61,7 @@ Namespace My
             props.Add("rejectRemoteRequests", True)
 
             ' Only the user who runs the program may use the channel.
-            Dim l As String = WindowsIdentity.GetCurrent().Name
-
-            props.Add("authorizedGroup", l)
+            props.Add("authorizedGroup", WindowsIdentity.GetCurrent().Name)
 
             channel = New IpcChannel(props, New BinaryClientFormatterSinkProvider(), New BinaryServerFormatterSinkProvider())
             ChannelServices.RegisterChannel(channel, False)
