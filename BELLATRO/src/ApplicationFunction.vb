@@ -335,14 +335,14 @@ Public Class ApplicationFunction
     End Function
 
     Public Shared Function ErrorMessageToString(ByVal Message As BellaTroShared.clsErrorMessage) As String
-        Dim ssh As String = GetText("ERRORE" & Format(Message.MessageCode, "00"))
+        Dim MessageBack As String = GetText("ERRORE" & Format(Message.MessageCode, "00"))
         If Message.Ex IsNot Nothing Then
-            ssh &= " " & Message.Ex.Message
+            MessageBack &= " " & Message.Ex.Message
         End If
         If Message.Parameter <> "" Then
-            ssh &= " " & GetText("PARAMETRO") & Message.Parameter
+            MessageBack &= " " & GetText("PARAMETRO") & Message.Parameter
         End If
-        Return ssh
+        Return MessageBack
     End Function
 
     Public Shared Sub AddLogMessage(ByVal statement As Integer, ByVal obyversion As BellaTroShared.clsVersion, ByVal ex As Exception, Optional ByVal parameter As String = "")
@@ -392,9 +392,9 @@ Public Class ApplicationFunction
                     Dim zipStream As Stream = zf.GetInputStream(zipEntry)
 
                     ' Manipulate the output filename here as desired.
-                    Dim fullZipToPath As String = Path.GetDirectoryName(fileName)
-                    If fullZipToPath.Length > 0 Then
-                        Directory.CreateDirectory(fullZipToPath)
+                    Dim directoryName As String = Path.GetDirectoryName(fileName)
+                    If directoryName.Length > 0 Then
+                        Directory.CreateDirectory(directoryName)
                     End If
 
                     ' Unzip file in buffered chunks. This is just as fast as unpacking to a buffer the full size
@@ -561,9 +561,9 @@ Public Class ApplicationFunction
             End If
         End If
         If RecreateExtractDir Then
-            For Each line In System.IO.Directory.GetFiles(ApplicationTempDir)
+            For Each TempFile In System.IO.Directory.GetFiles(ApplicationTempDir)
                 Try
-                    System.IO.File.Delete(line)
+                    System.IO.File.Delete(TempFile)
                 Catch ex As Exception
                     AddLogMessage(BellaTroShared.EnumLogMessage.DeletingFile, obyversion, ex)
                 End Try
@@ -775,7 +775,7 @@ Public Class ApplicationFunction
     Public Shared Function GetVersionToUpdate(ByVal obysoftwareData As clsSoftwareData, ByVal GetAllUpdates As Boolean) As SortedDictionary(Of String, BellaTroShared.clsVersion)
         Dim Miniver As SortedDictionary(Of String, BellaTroShared.clsVersion) = New SortedDictionary(Of String, BellaTroShared.clsVersion)
 
-        Dim CorrentLastVersionNonFull As String = ""
+        Dim LastFullVersion As String = ""
 
         Dim Miaversione As BellaTroShared.clsVersion
         For Each Miaversione In obysoftwareData.Software.VersionList
@@ -784,8 +784,8 @@ Public Class ApplicationFunction
                 VersioneAttuale = obysoftwareData.VersioneAttuale
             Else : VersioneAttuale = ""
             End If
-            If BellaTroShared.clsSharedUtilities.VersionToString(Miaversione.Version) > BellaTroShared.clsSharedUtilities.VersionToString(VersioneAttuale) And Miaversione.Full And BellaTroShared.clsSharedUtilities.VersionToString(Miaversione.Version) > BellaTroShared.clsSharedUtilities.VersionToString(CorrentLastVersionNonFull) And (Miaversione.Language = LinguaCorrente Or If(Miaversione.Language, "").Trim() = "") Then
-                CorrentLastVersionNonFull = Miaversione.Version
+            If BellaTroShared.clsSharedUtilities.VersionToString(Miaversione.Version) > BellaTroShared.clsSharedUtilities.VersionToString(VersioneAttuale) And Miaversione.Full And BellaTroShared.clsSharedUtilities.VersionToString(Miaversione.Version) > BellaTroShared.clsSharedUtilities.VersionToString(LastFullVersion) And (Miaversione.Language = LinguaCorrente Or If(Miaversione.Language, "").Trim() = "") Then
+                LastFullVersion = Miaversione.Version
             End If
         Next
 
@@ -795,7 +795,7 @@ Public Class ApplicationFunction
                 VersioneAttuale = obysoftwareData.VersioneAttuale
             Else : VersioneAttuale = ""
             End If
-            If BellaTroShared.clsSharedUtilities.VersionToString(Miaversione.Version) > BellaTroShared.clsSharedUtilities.VersionToString(VersioneAttuale) And (Miaversione.Language = LinguaCorrente Or Miaversione.Language = "") And BellaTroShared.clsSharedUtilities.VersionToString(Miaversione.Version) >= BellaTroShared.clsSharedUtilities.VersionToString(CorrentLastVersionNonFull) Then
+            If BellaTroShared.clsSharedUtilities.VersionToString(Miaversione.Version) > BellaTroShared.clsSharedUtilities.VersionToString(VersioneAttuale) And (Miaversione.Language = LinguaCorrente Or Miaversione.Language = "") And BellaTroShared.clsSharedUtilities.VersionToString(Miaversione.Version) >= BellaTroShared.clsSharedUtilities.VersionToString(LastFullVersion) Then
 
                 If Miaversione.Version <> "1.0.0.0000" Then
                     Miaversione.RegistryName = obysoftwareData.Software.RegistryName

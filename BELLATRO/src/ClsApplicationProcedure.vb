@@ -73,12 +73,12 @@ Public Class ClsApplicationProcedure
         ' The list is cleared first so a repeated call does not fail on duplicate keys in Add.
         gc_SpecialFolder.Clear()
 
-        Dim fields As Type = GetType(Environment.SpecialFolder)
-        Dim enumNames() As String = [Enum].GetNames(fields)
+        Dim SpecialFolderType As Type = GetType(Environment.SpecialFolder)
+        Dim enumNames() As String = [Enum].GetNames(SpecialFolderType)
 
         For Each SpecialDir As String In enumNames
 
-            Dim f As FieldInfo = fields.GetField(SpecialDir)
+            Dim f As FieldInfo = SpecialFolderType.GetField(SpecialDir)
 
             ' The key is the enum name, so names that share a value are each added once and Add
             ' never meets a duplicate. For a static enum field, the argument to GetValue is
@@ -91,16 +91,16 @@ Public Class ClsApplicationProcedure
     ''' <returns> Path tradotto </returns>
     Public Shared Function ApplySpecialDir(path As String) As String
 
-        Dim br As String
+        Dim TranslatedPath As String
 
-        br = path
+        TranslatedPath = path
         ' Tokens are enum names in square brackets and match in any case. For example,
         ' "[desktop]\Logs" becomes the Desktop folder path followed by "\Logs". Bracketed text
         ' that is not an enum name is left as it is. A folder that does not exist on the machine
         ' gives an empty path.
-        gc_SpecialFolder.ToList().ForEach(Sub(kp) br = Replace(br, "[" & kp.Key & "]", Environment.GetFolderPath(kp.Value), , , CompareMethod.Text))
+        gc_SpecialFolder.ToList().ForEach(Sub(kp) TranslatedPath = Replace(TranslatedPath, "[" & kp.Key & "]", Environment.GetFolderPath(kp.Value), , , CompareMethod.Text))
 
-        Return br
+        Return TranslatedPath
     End Function
 
     ''' <summary> Carica le impostazioni utente </summary>
@@ -347,8 +347,8 @@ Public Class ClsApplicationProcedure
 
         'legge dal file Develop.txt la posizione della cartella dati
         If FileIO.FileSystem.FileExists(Application.StartupPath & "\Develop.txt") Then
-            Dim xmlContent As String = File.ReadAllText(Application.StartupPath & "\Develop.txt", System.Text.Encoding.Default)
-            Dim matches As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(xmlContent, "^ApplicationCommonDataDir = ([^\r\n]*):?\r?$", System.Text.RegularExpressions.RegexOptions.Multiline)
+            Dim DevelopText As String = File.ReadAllText(Application.StartupPath & "\Develop.txt", System.Text.Encoding.Default)
+            Dim matches As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(DevelopText, "^ApplicationCommonDataDir = ([^\r\n]*):?\r?$", System.Text.RegularExpressions.RegexOptions.Multiline)
             If matches IsNot Nothing AndAlso matches.Groups(1).Success Then
                 tmpPath = matches.Groups(1).Value
                 If tmpPath.StartsWith("\") Then
@@ -446,9 +446,9 @@ Public Class ClsApplicationProcedure
     End Sub
 
     Public Shared Function CheckDesignMode() As Boolean
-        Dim cpu As Process = System.Diagnostics.Process.GetCurrentProcess
+        Dim CurrentProcess As Process = System.Diagnostics.Process.GetCurrentProcess
         ' visual studio design mode is running
-        Return (cpu.ProcessName = "devenv") Or LicenseManager.CurrentContext.UsageMode = LicenseUsageMode.Designtime
+        Return (CurrentProcess.ProcessName = "devenv") Or LicenseManager.CurrentContext.UsageMode = LicenseUsageMode.Designtime
     End Function
 
     ''' <summary> Effettua il controllo sull'esistenza di un record restituendo un valore di Default </summary>

@@ -265,8 +265,8 @@ Public Class ClsCoreData
                         }
                         Return l_gruppo1
                     End Function,
-                    Sub(innerL_gruppo1 As ClsGruppo)
-                        gc_gruppi.Add(innerL_gruppo1.Key, innerL_gruppo1)
+                    Sub(Gruppo As ClsGruppo)
+                        gc_gruppi.Add(Gruppo.Key, Gruppo)
                     End Sub,
                     Nothing,
                     Nothing)

@@ -22,9 +22,9 @@ Public Class UsrCtrlSoftware
         ' Every visibility and size change up to EndUpdate is applied in one layout pass. Any new
         ' early Return must stay above this line.
         LayoutControl1.BeginUpdate()
-        Dim Size110 As New System.Drawing.Size(70, 58)
+        Dim ButtonSize As New System.Drawing.Size(70, 58)
         ' SizeTitle is 140 x 50 (58 - 8). It is used for the action button, not the title.
-        Dim SizeTitle As New System.Drawing.Size(140, Size110.Height - 8)
+        Dim SizeTitle As New System.Drawing.Size(140, ButtonSize.Height - 8)
 
         SoftwareImage.Image = Software.ImagePicture
         SoftwareTitle.Text = Software.Titolo
@@ -53,9 +53,9 @@ Public Class UsrCtrlSoftware
         BtnSoftwareManuale.SetControl(ClsApplicationProcedure.GetSvgImage("SOFTWARE_MANUALE"), ClsApplicationProcedure.GetSvgImage("SOFTWARE_MANUALE_S"), ClsApplicationProcedure.Traduzione(ClsApplicationProcedure.GetControlText(Me, BtnSoftwareManuale, "Caption")), Color.LightGray)
         BtnSoftwareVideocorso.SetControl(ClsApplicationProcedure.GetSvgImage("SOFTWARE_VIDEOCORSO"), ClsApplicationProcedure.GetSvgImage("SOFTWARE_VIDEOCORSO_S"), ClsApplicationProcedure.Traduzione(ClsApplicationProcedure.GetControlText(Me, BtnSoftwareVideocorso, "Caption")), Color.LightGray)
 
-        ClsApplicationProcedure.SetLayoutSize(LayoutControl1, BtnSoftwareDettagli, Size110)
-        ClsApplicationProcedure.SetLayoutSize(LayoutControl1, BtnSoftwareManuale, Size110)
-        ClsApplicationProcedure.SetLayoutSize(LayoutControl1, BtnSoftwareVideocorso, Size110)
+        ClsApplicationProcedure.SetLayoutSize(LayoutControl1, BtnSoftwareDettagli, ButtonSize)
+        ClsApplicationProcedure.SetLayoutSize(LayoutControl1, BtnSoftwareManuale, ButtonSize)
+        ClsApplicationProcedure.SetLayoutSize(LayoutControl1, BtnSoftwareVideocorso, ButtonSize)
 
         CheckEdit1.Properties.AllowFocused = False
         CheckEdit1.Properties.Caption = ""

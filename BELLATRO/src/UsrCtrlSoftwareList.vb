@@ -33,9 +33,9 @@ Public Class UsrCtrlSoftwareList
             Sub(l)
                 ' The control reference is taken before the item is removed so it can still be
                 ' disposed afterwards.
-                Dim asd As Control = l.Control
+                Dim ItemControl As Control = l.Control
                 GruppoSoftware.Remove(l)
-                asd.Dispose()
+                ItemControl.Dispose()
             End Sub)
     End Sub
 

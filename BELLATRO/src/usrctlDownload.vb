@@ -190,7 +190,6 @@ Public Class usrctlDownload
         Else
 
             Dim rate As Integer = 1024 * 512
-            rate = Math.Truncate(rate)
 
             Dim FileToGet As FileStream = Nothing
             Dim FileToSave As FileStream = Nothing
@@ -204,15 +203,15 @@ Public Class usrctlDownload
                 Me.Invoke(New DownloadCompleteSafe(AddressOf DownloadComplete), New Object() {True})
                 Exit Sub
             End Try
-            Dim fFile As Stopwatch = New Stopwatch()
+            Dim sw As Stopwatch = New Stopwatch()
             Dim speed As Double = -1
-            Dim strCount As Byte() = New Byte((rate) - 1) {}
+            Dim byteBuffer As Byte() = New Byte((rate) - 1) {}
             Dim downloadposizione As Long
 
             Dim countCalculate As Integer = 0
             Dim bytesCalculate As Long = 0
-            Dim changeTextsSafe0 As New ChangeTextsSafe(AddressOf ChangeTexts)
-            Me.Invoke(changeTextsSafe0, New Object() {0, 0, 0, 0})
+            Dim changeTextsDelegate As New ChangeTextsSafe(AddressOf ChangeTexts)
+            Me.Invoke(changeTextsDelegate, New Object() {0, 0, 0, 0})
             Try
                 Do
 
@@ -221,20 +220,20 @@ Public Class usrctlDownload
                         Exit Do
                     End If
 
-                    fFile.Start()
+                    sw.Start()
 
-                    Dim iBytesRead As Integer = FileToGet.Read(strCount, 0, strCount.Length)
-                    FileToSave.Write(strCount, 0, iBytesRead)
+                    Dim iBytesRead As Integer = FileToGet.Read(byteBuffer, 0, byteBuffer.Length)
+                    FileToSave.Write(byteBuffer, 0, iBytesRead)
                     downloadposizione += iBytesRead
                     Dim percent As Long = (downloadposizione * 100) / FileToGet.Length
-                    Me.Invoke(changeTextsSafe0, New Object() {FileToGet.Length, downloadposizione, percent, speed})
+                    Me.Invoke(changeTextsDelegate, New Object() {FileToGet.Length, downloadposizione, percent, speed})
 
-                    fFile.Stop()
+                    sw.Stop()
                     countCalculate += 1
                     bytesCalculate += iBytesRead
-                    If countCalculate >= 5 AndAlso fFile.ElapsedMilliseconds > 0 Then
-                        speed = bytesCalculate / (fFile.ElapsedMilliseconds / 1000)
-                        fFile.Reset()
+                    If countCalculate >= 5 AndAlso sw.ElapsedMilliseconds > 0 Then
+                        speed = bytesCalculate / (sw.ElapsedMilliseconds / 1000)
+                        sw.Reset()
                         countCalculate = 0
                         bytesCalculate = 0
                     End If

@@ -28,17 +28,17 @@ Namespace My
                        System.IO.Path.GetFileName(CType(fex, System.IO.FileNotFoundException).FileName) = ClsCoreData.ApplicationInfo.ZipName _
                         Then
                     Dim selectedReg As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(ClsCoreData.ApplicationInfo.RegistryPath)
-                    Dim l As String = selectedReg?.GetValue("Language") & ""
-                    If l = "" Then
-                        l = Registry.GetValue($"HKEY_LOCAL_MACHINE\Software\Wow6432Node\{ClsCoreData.ApplicationInfo.CustomerName}\{ClsCoreData.ApplicationInfo.Registro_programma}", "LANGUAGE", "")
+                    Dim Language As String = selectedReg?.GetValue("Language") & ""
+                    If Language = "" Then
+                        Language = Registry.GetValue($"HKEY_LOCAL_MACHINE\Software\Wow6432Node\{ClsCoreData.ApplicationInfo.CustomerName}\{ClsCoreData.ApplicationInfo.Registro_programma}", "LANGUAGE", "")
                     End If
-                    If l = "" Then
-                        l = Registry.GetValue($"HKEY_LOCAL_MACHINE\SOFTWARE\{ClsCoreData.ApplicationInfo.CustomerName}\{ClsCoreData.ApplicationInfo.Registro_programma}", "LANGUAGE", "")
+                    If Language = "" Then
+                        Language = Registry.GetValue($"HKEY_LOCAL_MACHINE\SOFTWARE\{ClsCoreData.ApplicationInfo.CustomerName}\{ClsCoreData.ApplicationInfo.Registro_programma}", "LANGUAGE", "")
                     End If
-                    If l = "" Then
-                        l = "IT"
+                    If Language = "" Then
+                        Language = "IT"
                     End If
-                    Select Case l
+                    Select Case Language
                         Case "IT"
                             MessageBox.Show("Errore ProgramData, file di sistema non trovato.", "Zenbeto Application Manager", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Case Else
